@@ -1,4 +1,3 @@
-using MotionControl;
 using System;
 using System.Collections.Generic;
 using System.Diagnostics;

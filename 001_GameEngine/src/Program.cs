@@ -4,7 +4,6 @@ using System.Threading;
 using System.Windows.Forms;
 using System.IO;
 using System.Text;
-using GameEngine.Source;
 
 namespace GameEngine
 {

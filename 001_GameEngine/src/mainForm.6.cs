@@ -7,7 +7,6 @@ using System.Resources;
 using System.Runtime.Serialization.Formatters.Binary;
 using System.Threading;
 using System.Windows.Forms;
-using static GameEngine.NativeMethods;
 
 namespace GameEngine
 {

@@ -1,4 +1,3 @@
-using News_FormsPlugin;
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
@@ -11,7 +10,6 @@ using System.Net.Http;
 using System.Reflection;
 using System.Threading;
 using System.Windows.Forms;
-using WindowsInput;
 
 namespace GameEngine
 {
