@@ -111,15 +111,15 @@ namespace GameEngine
         }
 
         /// <summary>
-        /// Builds one UDP socket per redirect entry for this game. IPAddress.Parse throws on a
-        /// malformed Ip, which would stop the data thread before it starts receiving.
+        /// Builds one UDP socket per redirect entry (expert and user) for this game. IPAddress.Parse
+        /// throws on a malformed Ip, which would stop the data thread before it starts receiving.
         /// </summary>
         void InitRedirectSocket(string gameName)
         {
             sockRedirects.Clear();
             endPointRedirects.Clear();
 
-            RedirectData[] redirectDatas = Settings.redirectDatas.Where(x => x.gameName == gameName).ToArray();
+            RedirectData[] redirectDatas = Settings.redirectDatas.Concat(Settings.userRedirectDatas).Where(x => x.gameName == gameName).ToArray();
 
             foreach (RedirectData rData in redirectDatas)
             {

@@ -161,7 +161,7 @@ namespace GameEngine
             {
                 HttpClient httpClient = new HttpClient();
                 httpClient.Timeout = TimeSpan.FromSeconds(5000);
-                httpClient.BaseAddress = new Uri("https://updates.example/soft/");
+                httpClient.BaseAddress = new Uri(versionInfoForm.updateServer);
 
                 HttpRequestMessage headRequest = new HttpRequestMessage(HttpMethod.Get, "version.ini");
                 var response = await httpClient.SendAsync(headRequest);
@@ -186,7 +186,7 @@ namespace GameEngine
                 versionInfo = "";
                 HttpClient httpClient = new HttpClient();
                 httpClient.Timeout = TimeSpan.FromSeconds(5000);
-                httpClient.BaseAddress = new Uri("https://updates.example/soft/");
+                httpClient.BaseAddress = new Uri(versionInfoForm.updateServer);
 
                 HttpRequestMessage headRequest = new HttpRequestMessage(HttpMethod.Get, "version_info.txt");
                 var response = await httpClient.SendAsync(headRequest);
@@ -209,7 +209,7 @@ namespace GameEngine
                     try
                     {
                         httpClient.Timeout = TimeSpan.FromSeconds(20000);
-                        httpClient.BaseAddress = new Uri("https://updates.example/soft/");
+                        httpClient.BaseAddress = new Uri(versionInfoForm.updateServer);
 
                         var task = httpClient.GetStreamAsync("install_ELVODEX_Center.exe");
                         using (var response = task)
@@ -630,6 +630,16 @@ namespace GameEngine
             axisAButton.SetActive(false);
             selectGameAxis(gameCombo.Text.Replace("✱", ""), axisAButton.active ? 0 : 1);
             setAxisPresets();
+        }
+
+        private void interface0Button_Click(object sender, EventArgs e)
+        {
+            interface0Button.BackColor = Color.FromArgb(129, 191, 251);
+            interface1Button.BackColor = interface2Button.BackColor = interface3Button.BackColor = interface4Button.BackColor = interface5Button.BackColor = interface6Button.BackColor =
+            interface7Button.BackColor = interface8Button.BackColor = Color.Gainsboro;
+
+            presetsCombo.SelectedIndex = -1;
+            selectInterface(0);
         }
 
         private void interface1Button_Click(object sender, EventArgs e)

@@ -665,16 +665,18 @@ namespace GameEngine
 
 		void descGameButton1_Click(object sender, EventArgs e)
 		{
-			this.descGameButton1.SetActive(true);
-			this.descGameButton2.SetActive(false);
-			this.descGameButton3.SetActive(false);
-			this.descGameButton4.SetActive(false);
-			this.descGameButton5.SetActive(false);
+			// Each of the five buttons shows the picture of its own number.
+			int i = Math.Max(0, Array.IndexOf(new object[] { descGameButton1, descGameButton2, descGameButton3, descGameButton4, descGameButton5 }, sender));
+			this.descGameButton1.SetActive(i == 0);
+			this.descGameButton2.SetActive(i == 1);
+			this.descGameButton3.SetActive(i == 2);
+			this.descGameButton4.SetActive(i == 3);
+			this.descGameButton5.SetActive(i == 4);
 			base.Refresh();
 			// Help images that fit in 546×296 are centred; larger ones are stretched. An empty
 			// list clears the picture.
-			this.helpGamePicture.BackgroundImageLayout = ((this.helpGameImages.Count > 0 && this.helpGameImages[0].Width <= 546 && this.helpGameImages[0].Height <= 296) ? ImageLayout.Center : ImageLayout.Stretch);
-			this.helpGamePicture.BackgroundImage = ((this.helpGameImages.Count > 0) ? this.helpGameImages[0] : null);
+			this.helpGamePicture.BackgroundImageLayout = ((this.helpGameImages.Count > i && this.helpGameImages[i].Width <= 546 && this.helpGameImages[i].Height <= 296) ? ImageLayout.Center : ImageLayout.Stretch);
+			this.helpGamePicture.BackgroundImage = ((this.helpGameImages.Count > i) ? this.helpGameImages[i] : null);
 		}
 
 		void mainRedirectButton_Click(object sender, EventArgs e)
@@ -797,10 +799,27 @@ namespace GameEngine
 
 		void windConstPanelCheck_CheckedChanged(object sender, EventArgs e)
 		{
+			Settings.windConst = this.windConstPanelCheck.Checked;
+			if (this.windConstPanelCheck.Checked) setEnabledWindConst();
+			if (!this.loadStartData) Settings.Save();
 		}
 
 		void windFromGamePanelCheck_CheckedChanged(object sender, EventArgs e)
 		{
+			Settings.windFromGame = this.windFromGamePanelCheck.Checked;
+			if (this.windFromGamePanelCheck.Checked) setEnabledWindFromGame();
+			if (!this.loadStartData) Settings.Save();
+		}
+
+		void windPorogTrack_ValueChanged()
+		{
+			Settings.windPorog = this.windPorogTrack.Value;
+		}
+
+		void logCheck_CheckedChanged(object sender, EventArgs e)
+		{
+			Settings.logging = this.logCheck.Checked;
+			if (!this.loadStartData) Settings.Save();
 		}
 
 		void windCoefAlwaysTrack_ValueChanged()
@@ -825,6 +844,22 @@ namespace GameEngine
 		void instructionButton_Click(object sender, EventArgs e)
 		{
 			Process.Start(Path.GetDirectoryName(Application.ExecutablePath) + "\\SetUp\\Helps\\manual_2DOF_Center.pdf");
+		}
+
+		/// <summary>
+		/// Wind-from-game mode: the coefficient and threshold tracks are enabled, and the constant
+		/// check box and its track are turned off.
+		/// </summary>
+		void setEnabledWindFromGame()
+		{
+			this.label68.ForeColor = (this.label95.ForeColor = (this.label96.ForeColor = Color.White));
+			this.label69.ForeColor = (this.label88.ForeColor = (this.label89.ForeColor = Color.FromArgb(161, 165, 181)));
+			this.label90.ForeColor = (this.label91.ForeColor = (this.label93.ForeColor = (this.label94.ForeColor = Color.White)));
+			this.windConstPanelCheck.Checked = false;
+			this.windPorogTrack.Enabled = true;
+			this.windFromGamePanelCheck.Checked = true;
+			this.windCoefTrack.Enabled = true;
+			this.windCoefAlwaysTrack.Enabled = false;
 		}
 
 		/// <summary>

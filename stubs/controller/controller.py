@@ -1,0 +1,51 @@
+#!/usr/bin/env python3
+"""Stand-in for the platform's serial controller (not the real board).
+
+Creates the serial port the settings name (COM3 -> the file COM3 in the program's folder, where
+Mono opens it) as one end of a socat pseudo-terminal pair, and acts as the device on the other
+end: every frame the program writes is logged as one line (time, text), and the "INF" probe of
+SerialInterface.GetConnectedDevices is answered with the five-character serial.
+The program must run with LD_PRELOAD=<this folder>/libptyioctl.so (built here on first start).
+
+  python3 stubs/controller/controller.py 001_GameEngine/src/bin/Debug/net48 [--port COM3] [--serial 20000] [--log FILE]
+"""
+import argparse, os, select, signal, subprocess, sys, time
+
+ap = argparse.ArgumentParser()
+ap.add_argument('dir', help="the program's folder")
+ap.add_argument('--port', default='COM3')
+ap.add_argument('--serial', default='20000', help='answer to INF: device tile, any, interface, any, any')
+ap.add_argument('--log', help='default: <dir>/<port>.log')
+a = ap.parse_args()
+
+here = os.path.dirname(os.path.abspath(__file__))
+lib = os.path.join(here, 'libptyioctl.so')
+if not os.path.exists(lib):
+    subprocess.check_call(['gcc', '-shared', '-fPIC', '-o', lib, os.path.join(here, 'ptyioctl.c'), '-ldl'])
+
+port = os.path.join(os.path.abspath(a.dir), a.port)
+device = port + '.device'
+for p in (port, device):
+    if os.path.lexists(p):
+        os.remove(p)
+socat = subprocess.Popen(['socat', 'pty,raw,echo=0,link=' + port, 'pty,raw,echo=0,link=' + device])
+while not (os.path.exists(port) and os.path.exists(device)):
+    time.sleep(0.05)
+# Holding the program's end open keeps the pair alive while the program closes and reopens it.
+keep = os.open(port, os.O_RDWR | os.O_NOCTTY)
+fd = os.open(device, os.O_RDWR | os.O_NOCTTY)
+log = open(a.log or port + '.log', 'a', buffering=1)
+print('controller on %s, serial %s, frames to %s; run the program with LD_PRELOAD=%s' % (port, a.serial, log.name, lib), flush=True)
+signal.signal(signal.SIGTERM, lambda *_: sys.exit(0))
+try:
+    while socat.poll() is None:
+        if not select.select([fd], [], [], 0.5)[0]:
+            continue
+        data = os.read(fd, 4096)
+        log.write('%.3f %s\n' % (time.time(), data.decode('latin-1')))
+        if b'INF' in data:
+            os.write(fd, a.serial.encode('ascii'))
+except KeyboardInterrupt:
+    pass
+finally:
+    socat.terminate()

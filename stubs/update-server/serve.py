@@ -1,0 +1,13 @@
+#!/usr/bin/env python3
+# Stand-in for the update server (a host that cannot be had here): serves the files of FOLDER
+# (version.ini, version_info.txt, the installer) over HTTP on 127.0.0.1.
+# Usage: serve.py FOLDER [PORT]; without PORT (or 0) a free port is taken. The first line
+# printed is the base address to put in GameEngine.exe.config as UpdateServer.
+import functools, http.server, sys
+
+folder = sys.argv[1]
+port = int(sys.argv[2]) if len(sys.argv) > 2 else 0
+handler = functools.partial(http.server.SimpleHTTPRequestHandler, directory=folder)
+server = http.server.ThreadingHTTPServer(("127.0.0.1", port), handler)
+print("http://127.0.0.1:%d/" % server.server_address[1], flush=True)
+server.serve_forever()

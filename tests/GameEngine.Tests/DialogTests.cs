@@ -1,0 +1,250 @@
+using System;
+using System.Diagnostics;
+using System.IO;
+using System.Linq;
+using System.Net;
+using System.Net.Sockets;
+using System.Reflection;
+using System.Threading;
+using System.Threading.Tasks;
+using System.Windows.Forms;
+using GameEngine;
+using Xunit;
+
+/// <summary>
+/// The program's main window on its own UI thread, loaded the way Program.Main loads it, with the
+/// update server stand-in (stubs/update-server) serving a version that differs from the window's.
+/// Dialogs are driven from the test thread while the UI thread runs them modally.
+/// </summary>
+public sealed class MainWindow : IDisposable
+{
+    public mainForm Main;
+    public readonly string UpdateFolder = Path.Combine(Path.GetTempPath(), "update-" + Guid.NewGuid().ToString("N"));
+    readonly Process server;
+
+    public MainWindow()
+    {
+        Directory.CreateDirectory(UpdateFolder);
+        File.WriteAllText(Path.Combine(UpdateFolder, "version.ini"), "0.0.1-other");
+        server = Process.Start(new ProcessStartInfo("python3", "../../../../../stubs/update-server/serve.py " + UpdateFolder)
+            { UseShellExecute = false, RedirectStandardOutput = true });
+        versionInfoForm.updateServer = server.StandardOutput.ReadLine();
+
+        Settings.ReadFileLangSettings();
+        ManualResetEvent shown = new ManualResetEvent(false);
+        Thread ui = new Thread(() =>
+        {
+            Main = new mainForm();
+            Main.Show();
+            shown.Set();
+            Application.Run();
+        }) { IsBackground = true };
+        ui.SetApartmentState(ApartmentState.STA);
+        ui.Start();
+        shown.WaitOne();
+        Until(() => (bool)Field("isLoaded"));
+        Ui(() => Main.Show());
+    }
+
+    public T Ui<T>(Func<T> f) => (T)Main.Invoke(f);
+    public void Ui(Action a) => Main.Invoke(a);
+    public object Field(string name) => Ui(() => typeof(mainForm).GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(Main));
+
+    /// <summary>Starts a handler of the main window without waiting for the dialog it opens.</summary>
+    public void Start(string handler, object sender = null) =>
+        Main.BeginInvoke((Action)(() => typeof(mainForm).GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(Main, new[] { sender, EventArgs.Empty })));
+
+    public void Until(Func<bool> done)
+    {
+        for (int i = 0; i < 150 && !done(); i++)
+            Thread.Sleep(100);
+        Assert.True(done());
+    }
+
+    /// <summary>The dialog of type F once it shows.</summary>
+    public F Dialog<F>() where F : Form
+    {
+        F form = null;
+        Until(() => (form = Ui(() => Application.OpenForms.OfType<F>().FirstOrDefault(x => x.Visible))) != null);
+        return form;
+    }
+
+    /// <summary>Acknowledges the message box that the action shows.</summary>
+    public string Acknowledge()
+    {
+        messageBoxForm box = Dialog<messageBoxForm>();
+        return Ui(() => { box.button1.PerformClick(); return box.label1.Text; });
+    }
+
+    public void Dispose()
+    {
+        mainForm.terminated = true;
+        Ui(() => { Main.Close(); Application.ExitThread(); });
+        mainForm.terminated = false;
+        server.Kill();
+        Directory.Delete(UpdateFolder, true);
+    }
+}
+
+[Collection("GameEngine")]
+public class DialogTests : IClassFixture<MainWindow>
+{
+    readonly MainWindow w;
+    // A UDP game (SetUp\Games.txt).
+    const string game = "RBR";
+
+    public DialogTests(MainWindow w)
+    {
+        this.w = w;
+        w.Ui(() => w.Main.gameCombo.SelectedIndex = w.Main.gameCombo.Items.Cast<object>().ToList().FindIndex(x => x.ToString().Replace("✱", "") == game));
+    }
+
+    [Fact]
+    public void FilterValuesRoundTripThroughTheFltButtonText()
+    {
+        Button flt = w.Main.fltAxis1aDof1Button;
+        w.Start("fltAxis1aDof1Button_Click", flt);
+        filterForm form = w.Dialog<filterForm>();
+        w.Ui(() =>
+        {
+            form.smoothingTrack.Value = 5;
+            form.nonlinearText.Text = "7";
+            form.deathToZeroTime.Text = "6000";
+            form.antirollText.Text = "x";
+            form.button1.PerformClick();
+        });
+        Assert.Equal("✱  5 7 0 0 0 0 6000 0", w.Ui(() => flt.Text));
+
+        w.Start("fltAxis1aDof1Button_Click", flt);
+        form = w.Dialog<filterForm>();
+        var shown = w.Ui(() => new { form.smoothingText.Text, form.nonlinearTrack.Value, time = form.deathToZeroTime.Text, timeTrack = form.deathToZeroTimeTrack.Value });
+        Assert.Equal(new { Text = "5", Value = 7, time = "6000", timeTrack = form.deathToZeroTimeTrack.Maximum }, shown);
+        w.Ui(() =>
+        {
+            form.clearSmoothingButton.PerformClick();
+            form.button2.PerformClick();
+        });
+        Assert.Equal("✱  5 7 0 0 0 0 6000 0", w.Ui(() => flt.Text));
+    }
+
+    [Fact]
+    public void PresetCreatedForAGameIsListedAndLoadsTheSameGridBack()
+    {
+        string name = "preset" + Guid.NewGuid().ToString("N").Substring(0, 6);
+        w.Ui(() => w.Main.procAxis1aDof1Combo.Text = "42");
+        w.Start("presetsButton_Click");
+        presetsForm presets = w.Dialog<presetsForm>();
+        w.Ui(() => presets.BeginInvoke((Action)(() => presets.button1.PerformClick())));
+        createPresetsForm create = w.Dialog<createPresetsForm>();
+        w.Ui(() =>
+        {
+            create.presetNameText.Text = name;
+            create.button1.PerformClick();
+        });
+        w.Acknowledge();
+        Assert.Contains(name, presetsForm.getAxisPresets(game));
+        Assert.Contains(name, w.Ui(() => presets.comboBox1.Items.Cast<string>().ToList()));
+
+        // The user picks it in the main window's combo.
+        w.Ui(() => w.Main.procAxis1aDof1Combo.Text = "-");
+        w.Main.BeginInvoke((Action)(() => w.Main.axisPresetCombo.SelectedItem = name));
+        Assert.StartsWith(name, w.Acknowledge());
+        Assert.Equal("42", w.Ui(() => w.Main.procAxis1aDof1Combo.Text));
+
+        // And in the presets window.
+        w.Ui(() => w.Main.procAxis1aDof1Combo.Text = "-");
+        w.Main.BeginInvoke((Action)(() => presets.comboBox1.SelectedItem = name));
+        w.Acknowledge();
+        Assert.Equal("42", w.Ui(() => w.Main.procAxis1aDof1Combo.Text));
+        w.Ui(() => presets.Close());
+        File.Delete(presetsForm.presetsPath(game) + name);
+    }
+
+    [Fact]
+    public void UserRedirectOfAGameReceivesThePacketsGameTelemetryGets()
+    {
+        using (UdpClient target = new UdpClient(new IPEndPoint(IPAddress.Loopback, 0)))
+        {
+            int port = ((IPEndPoint)target.Client.LocalEndPoint).Port;
+            w.Start("mainRedirectButton_Click");
+            redirectForm redirect = w.Dialog<redirectForm>();
+            w.Ui(() => redirect.BeginInvoke((Action)(() => redirect.button1.PerformClick())));
+            ipForm ip = w.Dialog<ipForm>();
+            w.Ui(() =>
+            {
+                ip.ipBox.Text = "127.0.0.1";
+                ip.portBox.Text = port.ToString();
+                ip.button1.PerformClick();
+            });
+            Assert.Equal(1, w.Ui(() => redirect.listBox1.Items.Count));
+            w.Ui(() => redirect.button3.PerformClick());
+
+            // The game runs (its plug-in, a process under its name) and sends to its UDP port.
+            Directory.CreateDirectory("SetUp/Plugins");
+            File.Copy("../../../../../001_GameEngine/src/bin/Debug/net48/SetUp/Plugins/RBR_GamePlugin.dll", "SetUp/Plugins/RBR_GamePlugin.dll", true);
+            Plugin plugin = Settings.plugins.Find(p => p.gameName == game);
+            plugin.processName = "dlgtestgame";
+            string exe = Path.Combine(Path.GetTempPath(), plugin.processName);
+            File.Copy("/bin/sleep", exe, true);
+            Process running = Process.Start(exe, "30");
+            try
+            {
+                w.Until(() => (bool)w.Field("gameRunning"));
+                int gamePort = Settings.gameDatas.Find(x => x.gameName == game && x.AxisIndex == 0).gamePort;
+                target.Client.ReceiveTimeout = 5000;
+                IPEndPoint from = null;
+                byte[] packet = { 1, 2, 3, 4, 5, 6, 7 };
+                using (UdpClient gameSender = new UdpClient())
+                    for (int i = 0; i < 3; i++)
+                        gameSender.Send(packet, packet.Length, "127.0.0.1", gamePort);
+                Assert.Equal(packet, target.Receive(ref from));
+            }
+            finally
+            {
+                running.Kill();
+                w.Until(() => !(bool)w.Field("gameRunning"));
+                plugin.processName = "";
+                Settings.userRedirectDatas.RemoveAll(x => x.gameName == game);
+                Settings.Save();
+            }
+        }
+    }
+
+    [Fact]
+    public void CaptureThenSaveStoresTheLimitsTelemetryShowed()
+    {
+        GameSettingsData saved = Settings.gameSettings.Find(x => x.gameName == game);
+        PropertyInfo[] limits = typeof(GameSettingsData).GetProperties().Where(p => p.PropertyType == typeof(double)).ToArray();
+        object[] before = limits.Select(p => p.GetValue(saved)).ToArray();
+        GameTelemetry telemetry = (GameTelemetry)w.Field("gameTelemetry");
+        w.Start("button1_Click");
+        tuningForm tuning = w.Dialog<tuningForm>();
+        Assert.Equal(w.Ui(() => w.Main.gameCombo.Text), w.Ui(() => tuning.gameCombo.Text));
+        telemetry.Roll = 0.5;
+        telemetry.Heave = -0.25;
+        w.Ui(() => tuning.CaptureButton.PerformClick());
+        telemetry.Roll = 0.75;
+        w.Until(() => w.Ui(() => tuning.rollMaxText.Text) == 0.75.ToString());
+        telemetry.Roll = -0.5;
+        w.Until(() => w.Ui(() => tuning.rollMinText.Text) == (-0.5).ToString());
+        w.Main.BeginInvoke((Action)(() => tuning.SaveButton.PerformClick()));
+        w.Acknowledge();
+        Assert.Equal(new[] { 0.75, -0.5, -0.25, -0.25 }, new[] { saved.maxRoll, saved.minRoll, saved.maxHeave, saved.minHeave });
+        w.Ui(() => tuning.Close());
+        for (int i = 0; i < limits.Length; i++)
+            limits[i].SetValue(saved, before[i]);
+        Settings.Save();
+    }
+
+    [Fact]
+    public void VersionCheckShowsTheLinkOnlyWhenTheServerVersionDiffers()
+    {
+        Assert.True(w.Ui(() => w.Main.label75.Visible));
+
+        File.WriteAllText(Path.Combine(w.UpdateFolder, "version.ini"), w.Ui(() => w.Main.label60.Text.Replace("Ver.", "").Trim()));
+        w.Ui(() => w.Main.label75.Visible = false);
+        Task check = w.Ui(() => (Task)typeof(mainForm).GetMethod("checkNewVersion", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(w.Main, null));
+        check.Wait();
+        Assert.False(w.Ui(() => w.Main.label75.Visible));
+    }
+}
