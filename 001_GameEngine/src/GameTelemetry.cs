@@ -382,7 +382,9 @@ namespace GameEngine
             {
                 while (!terminated)
                 {
-                    Process[] processlist = Process.GetProcesses();
+                    // A process that ends while the list is read has no name to read (Mono reads
+                    // it on first use and keeps it), so it is left out of this pass.
+                    Process[] processlist = Process.GetProcesses().Where(x => { try { return x.ProcessName != null; } catch { return false; } }).ToArray();
                     foreach (Process theprocess in processlist)
                     {
                         foreach (Plugin plugin in Settings.plugins)
@@ -552,7 +554,7 @@ namespace GameEngine
             // Plugins are found by convention: SetUp\Plugins\<game>_GamePlugin.dll holding the
             // type <game>_GamePlugin.GamePlugin. A missing file or type throws here, on the
             // watcher thread.
-            a = Assembly.LoadFrom(Path.GetDirectoryName(Application.ExecutablePath) + @"\SetUp\Plugins\" + gameName + "_GamePlugin.dll");
+            a = Assembly.LoadFrom(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "SetUp", "Plugins", gameName + "_GamePlugin.dll"));
             cname = gameName + "_GamePlugin.GamePlugin";
             t = a.GetType(cname);
             IPlugin_Game gamePlugin = (IPlugin_Game)Activator.CreateInstance(t);
@@ -638,7 +640,7 @@ namespace GameEngine
             Type t;
             string cname;
 
-            a = Assembly.LoadFrom(Path.GetDirectoryName(Application.ExecutablePath) + @"\SetUp\Plugins\" + gameName + "_GamePlugin.dll");
+            a = Assembly.LoadFrom(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "SetUp", "Plugins", gameName + "_GamePlugin.dll"));
             cname = gameName + "_GamePlugin.GamePlugin";
             t = a.GetType(cname);
             IPlugin_Game gamePlugin = (IPlugin_Game)Activator.CreateInstance(t);
@@ -741,7 +743,7 @@ namespace GameEngine
                 Type t;
                 string cname;
 
-                a = Assembly.LoadFrom(Path.GetDirectoryName(Application.ExecutablePath) + @"\SetUp\Plugins\" + gameName + "_GamePlugin.dll");
+                a = Assembly.LoadFrom(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "SetUp", "Plugins", gameName + "_GamePlugin.dll"));
                 cname = gameName + "_GamePlugin.GamePlugin";
                 t = a.GetType(cname);
                 IPlugin_Game gamePlugin = (IPlugin_Game)Activator.CreateInstance(t);

@@ -104,7 +104,7 @@ namespace GameEngine
                 if (File.Exists(setUp + "plugins"))
                     plugins = (List<Plugin>)Deserialize("plugins");
                 else
-                    plugins = ReadTable("Games.txt").Where(f => f[0] != "Default").Select(f => new Plugin(f[0], "", "", false, "", "", false)).ToList();
+                    plugins = ReadTable("Games.txt").Where(f => f[0] != "Default").Select(f => new Plugin(f[0], "", "", f[1] == "1", "", "", f[2] == "1")).ToList();
             });
         }
 
@@ -149,9 +149,9 @@ namespace GameEngine
                     gamesHelp[game] = File.ReadAllText(setUp + @"Helps\" + game + help);
                 if (gameDatas.Any(x => x.gameName == game)) continue;
                 added.Add(game);
-                gameDatas.Add(new AxisGameData(game, 0, Convert.ToInt32(f[1]), Convert.ToInt32(f[2]), Convert.ToInt32(f[4])));
-                gameDatas.Add(new AxisGameData(game, 1, Convert.ToInt32(f[1]), Convert.ToInt32(f[3]), Convert.ToInt32(f[4])));
-                double[] l = f.Skip(5).Select(x => Convert.ToDouble(x, CultureInfo.InvariantCulture)).ToArray();
+                gameDatas.Add(new AxisGameData(game, 0, Convert.ToInt32(f[3]), Convert.ToInt32(f[4]), Convert.ToInt32(f[6])));
+                gameDatas.Add(new AxisGameData(game, 1, Convert.ToInt32(f[3]), Convert.ToInt32(f[5]), Convert.ToInt32(f[6])));
+                double[] l = f.Skip(7).Select(x => Convert.ToDouble(x, CultureInfo.InvariantCulture)).ToArray();
                 gameSettings.Add(new GameSettingsData(game)
                 {
                     minPitch = l[0], maxPitch = l[1], minRoll = l[2], maxRoll = l[3], minYaw = l[4], maxYaw = l[5], minSurge = l[6], maxSurge = l[7],

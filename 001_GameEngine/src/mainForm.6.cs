@@ -68,7 +68,7 @@ namespace GameEngine
                 Array.Sort(files);
                 foreach (var file in files)
                 {
-                    helpGameImages.Add(Image.FromFile(file));
+                    helpGameImages.Add(Image.FromStream(new MemoryStream(File.ReadAllBytes(file))));
                 }
             }
             catch { }
@@ -192,7 +192,7 @@ namespace GameEngine
                 if (File.Exists(path))
                 {
 
-                    gamePicture.BackgroundImage = Image.FromFile(path);
+                    gamePicture.BackgroundImage = Image.FromStream(new MemoryStream(File.ReadAllBytes(path)));
                 }
             }
             catch { }

@@ -25,6 +25,7 @@ namespace GameEngine
             button2 = new Button { Bounds = new Rectangle(380, 280, 90, 28), DialogResult = DialogResult.Cancel };
             Controls.AddRange(new Control[] { textBox1, button1, button2 });
 
+            ActiveControl = button1;
             CancelButton = button2;
             ClientSize = new Size(480, 318);
             FormBorderStyle = FormBorderStyle.FixedDialog;

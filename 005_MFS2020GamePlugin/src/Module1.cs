@@ -168,6 +168,10 @@ namespace MFS2020_GamePlugin
         {
             uint num;
             int num2;
+            // stop closed the client and set terminated: a later game session starts afresh.
+            terminated = false;
+            UDPClient = new UdpClient();
+            UDPConnected = false;
             try
             {
                 // The current handle is kept so CloseConnection can release it once a new one is

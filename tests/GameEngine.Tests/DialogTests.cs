@@ -176,7 +176,7 @@ public class DialogTests : IClassFixture<MainWindow>
                 ip.portBox.Text = port.ToString();
                 ip.button1.PerformClick();
             });
-            Assert.Equal(1, w.Ui(() => redirect.listBox1.Items.Count));
+            w.Until(() => w.Ui(() => redirect.listBox1.Items.Count) == 1);
             w.Ui(() => redirect.button3.PerformClick());
 
             // The game runs (its plug-in, a process under its name) and sends to its UDP port.

@@ -1,0 +1,228 @@
+using System;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Diagnostics;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Threading;
+using System.Windows.Forms;
+using GameEngine;
+using Xunit;
+
+/// <summary>
+/// The main window as Program.Main and mainForm build it: every control and handler in place,
+/// language, axis grid, output test on the serial controller stand-in, and the single copy.
+/// </summary>
+[Collection("GameEngine")]
+public class MainFormTests : IClassFixture<MainWindow>
+{
+    const BindingFlags All = BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.Instance;
+    static readonly string dir = Path.GetDirectoryName(Application.ExecutablePath);
+    readonly MainWindow w;
+
+    public MainFormTests(MainWindow w)
+    {
+        this.w = w;
+    }
+
+    static object Get(object o, string name) =>
+        (o.GetType().GetField(name, All) ?? o.GetType().GetField("_" + name, All) ?? typeof(EventHandlerList).GetNestedType("ListEntry", All).GetField("_" + name, All)).GetValue(o);
+
+    /// <summary>The handlers attached to a component: its Events list and its own event fields.</summary>
+    static IEnumerable<Delegate> Handlers(Component c)
+    {
+        var list = new List<Delegate>();
+        object events = typeof(Component).GetProperty("Events", All).GetValue(c);
+        for (object e = Get(events, "head"); e != null; e = Get(e, "next"))
+            list.Add((Delegate)Get(e, "handler"));
+        list.AddRange(c.GetType().GetFields(All).Where(f => typeof(Delegate).IsAssignableFrom(f.FieldType)).Select(f => (Delegate)f.GetValue(c)));
+        return list.Where(d => d != null).SelectMany(d => d.GetInvocationList());
+    }
+
+    static string Caption(string lang, string key) =>
+        File.ReadAllLines(Path.Combine(dir, "SetUp", "Languages", lang + ".ini")).First(x => x.Contains(key)).Split('=')[1].Trim();
+
+    [Fact]
+    public void EveryControlIsCreatedAndEveryHandlerAttached()
+    {
+        mainForm m = w.Main;
+        FieldInfo[] controls = typeof(mainForm).GetFields(All).Where(f => typeof(Control).IsAssignableFrom(f.FieldType) && !typeof(Form).IsAssignableFrom(f.FieldType)).ToArray();
+        Assert.True(controls.Length > 500);
+        Assert.Empty(controls.Where(f => f.GetValue(m) == null).Select(f => f.Name));
+        // Every placed control sits on the window (the forms opened later are not fields of it).
+        Assert.Empty(controls.Select(f => (Control)f.GetValue(m)).Where(c => c.TopLevelControl != m).Select(c => c.Name));
+
+        var components = controls.Select(f => (Component)f.GetValue(m)).Concat(new Component[] { m, m.notifyIcon1 }).Concat(m.contextMenu1.MenuItems.Cast<Component>());
+        var attached = new HashSet<MethodInfo>(w.Ui(() => components.SelectMany(Handlers).Where(d => d.Target == m).Select(d => d.Method).ToList()));
+        var handlers = typeof(mainForm).GetMethods(All | BindingFlags.DeclaredOnly).Where(x =>
+        {
+            ParameterInfo[] p = x.GetParameters();
+            return p.Length == 2 ? p[0].ParameterType == typeof(object) && typeof(EventArgs).IsAssignableFrom(p[1].ParameterType)
+                : p.Length == 0 && (x.Name.EndsWith("_ValueChanged") || x.Name.EndsWith("_TrackMouseUp"));
+        }).ToList();
+        Assert.True(handlers.Count > 160);
+        Assert.Empty(handlers.Where(x => !attached.Contains(x)).Select(x => x.Name));
+    }
+
+    [Fact]
+    public void ChoosingALanguageRelabelsTheWindowAndIsKeptForTheNextStart()
+    {
+        ComboBox langCombo = (ComboBox)w.Field("langCombo");
+        try
+        {
+            w.Ui(() => langCombo.Text = "Русский");
+            Assert.Equal(Caption("Русский", "$Axis_Assignments"), w.Ui(() => w.Main.axisButton.Text));
+            Assert.Equal(Caption("Русский", "$Menu_Exit"), w.Ui(() => w.Main.contextMenu1.MenuItems[4].Text));
+            Settings.language.SetLanguage("");
+            Settings.ReadFileLangSettings();
+            Assert.Equal("Русский", Settings.language.lang);
+        }
+        finally
+        {
+            w.Ui(() => langCombo.Text = "English");
+        }
+        Assert.Equal(Caption("English", "$Axis_Assignments"), w.Ui(() => w.Main.axisButton.Text));
+    }
+
+    [Fact]
+    public void SavedAxisGridComesBackWhenTheGameIsChosenAgainAndResetClearsIt()
+    {
+        mainForm m = w.Main;
+        string game = Settings.plugins[0].gameName;
+        Action<string> choose = g => w.Ui(() => m.gameCombo.SelectedIndex = m.gameCombo.Items.Cast<object>().ToList().FindIndex(x => x.ToString().Replace("✱", "") == g));
+        Func<object> cell = () => w.Ui(() => new { proc = m.procAxis2aDof3Combo.Text, force = m.forceAxis2aDof3Combo.Text, dir = ((Panel)w.Field("dirAxis2aDof3Panel")).BackColor });
+        AxisDofData stored = Settings.gameAxes.Where(x => x.gameName == game && x.AxisIndex == 0).ElementAt(8);
+        var old = new { stored.Proc, stored.Force, stored.Dir };
+        choose(game);
+        try
+        {
+            w.Ui(() =>
+            {
+                m.forceAxis2aDof3Combo.Text = "Wind";
+                m.procAxis2aDof3Combo.Text = "250";
+                ((Panel)w.Field("dirAxis2aDof3Panel")).InvokeOnClick();
+            });
+            w.Start("saveAxisButton_Click");
+            w.Acknowledge();
+            choose("-");
+            Assert.Equal("-", w.Ui(() => m.procAxis2aDof3Combo.Text));
+            choose(game);
+            Assert.Equal(new { proc = "250", force = "Wind", dir = System.Drawing.Color.DodgerBlue }.ToString(), cell().ToString());
+
+            w.Ui(() => Invoke(m, "resetButton_Click"));
+            Assert.Equal(new { proc = "-", force = "-", dir = System.Drawing.Color.White }.ToString(), cell().ToString());
+        }
+        finally
+        {
+            stored.Proc = old.Proc;
+            stored.Force = old.Force;
+            stored.Dir = old.Dir;
+            Settings.Save();
+        }
+    }
+
+    static void Invoke(mainForm m, string handler) => typeof(mainForm).GetMethod(handler, All).Invoke(m, new object[] { null, EventArgs.Empty });
+
+    static string LastFrame(string log)
+    {
+        string line = File.ReadAllLines(log).LastOrDefault(x => x.Contains("[")) ?? "";
+        return line.Substring(line.LastIndexOf('[') + 1);
+    }
+
+    [Fact]
+    public void OutputTestWritesFramesToTheControllerAndTurnOffEasesToCentre()
+    {
+        Assert.Contains("libptyioctl.so", Environment.GetEnvironmentVariable("LD_PRELOAD") ?? "");
+        string log = Path.Combine(dir, "COM3.window.log");
+        File.Delete(log);
+        Process controller = Process.Start(new ProcessStartInfo("python3", Path.Combine(dir, "../../../../../stubs/controller/controller.py") + " " + dir + " --log " + log)
+            { UseShellExecute = false, RedirectStandardOutput = true });
+        controller.StandardOutput.ReadLine();
+        mainForm m = w.Main;
+        InterfaceSerialData main = Settings.interfaces[0], saved = (InterfaceSerialData)typeof(object).GetMethod("MemberwiseClone", All).Invoke(main, null);
+        int model = Settings.modelPlatform;
+        try
+        {
+            // Interface 0 set up in the window as an admin does, then the test turned on.
+            w.Ui(() =>
+            {
+                Invoke(m, "interface0Button_Click");
+                m.comCombo.Text = "3";
+                ((TextBox)w.Field("interfaceText")).Text = "[<Motor1a><Motor2a>]";
+                ((ComboBox)w.Field("interfaceMsCombo")).Text = "20";
+            });
+            w.Start("saveInterfaceButton_Click");
+            w.Acknowledge();
+            Assert.Equal("3", main.comPort);
+            w.Ui(() => Invoke(m, "turnOnTestButton_Click"));
+            Thread.Sleep(500);
+            Assert.Equal("7F7F]", LastFrame(log));
+            w.Ui(() => ((CustomTrackBar)w.Field("rollTestTrack")).Value = 200);
+            Thread.Sleep(500);
+            string moved = LastFrame(log);
+            Assert.NotEqual("7F7F]", moved);
+
+            w.Ui(() => Invoke(m, "turnOnTestButton_Click"));
+            w.Until(() => !m.serialInterface0.isComPortOpened());
+            Assert.Equal("7F7F]", LastFrame(log));
+            // Eased back step by step, not sent to the centre at once.
+            Assert.True(File.ReadAllLines(log).SkipWhile(x => !x.EndsWith(moved)).Select(x => x.Substring(x.LastIndexOf('['))).Distinct().Count() > 10);
+        }
+        finally
+        {
+            w.Ui(() => m.serialInterface0?.Free());
+            m.serialInterface0 = null;
+            Settings.interfaces[0] = saved;
+            Settings.modelPlatform = model;
+            Settings.Save();
+            Process.Start("kill", controller.Id.ToString()).WaitForExit();
+            controller.WaitForExit();
+        }
+    }
+}
+
+/// <summary>Program.Main on its own thread, as the program starts, with a second copy in the same process.</summary>
+[Collection("GameEngine")]
+public class StartTests
+{
+    [Fact]
+    public void ProgramOpensTheWindowRefusesASecondCopyAndExitsFromTheTray()
+    {
+        MethodInfo main = typeof(mainForm).Assembly.GetType("GameEngine.Program").GetMethod("Main", BindingFlags.NonPublic | BindingFlags.Static);
+        Thread first = new Thread(() => main.Invoke(null, null)), second = new Thread(() => main.Invoke(null, null));
+        Application.ThreadException += (s, e) => Console.WriteLine("DEBUGX " + e.Exception);
+        first.SetApartmentState(ApartmentState.STA);
+        first.Start();
+        mainForm m = null;
+        Func<Func<object>, object> ui = f => m.Invoke(f);
+        for (int i = 0; i < 150 && !((m = loadingForm.form?.mainForm) != null && m.IsHandleCreated && (bool)ui(() => typeof(mainForm).GetField("isLoaded", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(m))); i++)
+            Thread.Sleep(100);
+        Console.WriteLine("DEBUGX form=" + loadingForm.form + " main=" + loadingForm.form?.mainForm + " handle=" + m?.IsHandleCreated + " lang=" + Settings.language.lang + " term=" + mainForm.terminated);
+        Assert.True((bool)ui(() => m.Visible && !loadingForm.form.Visible));
+        Assert.Equal(File.ReadAllLines(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "SetUp", "Languages", "English.ini")).First(x => x.Contains("$Tools")).Split('=')[1].Trim(), ui(() => m.toolsButton.Text));
+
+        second.Start();
+        Form box = null;
+        for (int i = 0; i < 100 && (box = Application.OpenForms.Cast<Form>().FirstOrDefault(x => x.Text == "2DOF Center")) == null; i++)
+            Thread.Sleep(100);
+        Assert.Contains("already", (string)box.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(box));
+        box.Invoke((Action)box.Close);
+        Assert.True(second.Join(5000));
+
+        // Closing the window only hides it; Exit in the tray menu ends the program.
+        ui(() => { m.Close(); return null; });
+        Assert.False((bool)ui(() => m.Visible));
+        ui(() => { m.contextMenu1.MenuItems[4].PerformClick(); return null; });
+        Assert.True(first.Join(10000));
+        mainForm.terminated = false;
+        GC.Collect();
+        GC.WaitForPendingFinalizers();
+    }
+}
+
+static class PanelClick
+{
+    /// <summary>A user's click on a panel (OnClick is protected).</summary>
+    public static void InvokeOnClick(this Panel p) => typeof(Control).GetMethod("OnClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(p, new object[] { EventArgs.Empty });
+}
