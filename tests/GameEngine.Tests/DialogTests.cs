@@ -14,36 +14,55 @@ using Xunit;
 /// <summary>
 /// The program's main window on its own UI thread, loaded the way Program.Main loads it, with the
 /// update server stand-in (stubs/update-server) serving a version that differs from the window's.
+/// One window serves every test class of the process (Mono's WinForms takes no second UI thread).
 /// Dialogs are driven from the test thread while the UI thread runs them modally.
 /// </summary>
-public sealed class MainWindow : IDisposable
+public sealed class MainWindow
 {
-    public mainForm Main;
-    public readonly string UpdateFolder = Path.Combine(Path.GetTempPath(), "update-" + Guid.NewGuid().ToString("N"));
-    readonly Process server;
+    static mainForm main;
+    public mainForm Main => main;
+    public readonly string UpdateFolder = Path.GetFullPath("update-server");
 
     public MainWindow()
     {
-        Directory.CreateDirectory(UpdateFolder);
-        File.WriteAllText(Path.Combine(UpdateFolder, "version.ini"), "0.0.1-other");
-        server = Process.Start(new ProcessStartInfo("python3", "../../../../../stubs/update-server/serve.py " + UpdateFolder)
-            { UseShellExecute = false, RedirectStandardOutput = true });
-        versionInfoForm.updateServer = server.StandardOutput.ReadLine();
-
-        Settings.ReadFileLangSettings();
-        ManualResetEvent shown = new ManualResetEvent(false);
-        Thread ui = new Thread(() =>
+        lock (typeof(MainWindow))
         {
-            Main = new mainForm();
-            Main.Show();
-            shown.Set();
-            Application.Run();
-        }) { IsBackground = true };
-        ui.SetApartmentState(ApartmentState.STA);
-        ui.Start();
-        shown.WaitOne();
-        Until(() => (bool)Field("isLoaded"));
-        Ui(() => Main.Show());
+            if (main != null)
+                return;
+            Directory.CreateDirectory(UpdateFolder);
+            File.WriteAllText(Path.Combine(UpdateFolder, "version.ini"), "0.0.1-other");
+            // The stand-in ends when this process closes its stdin.
+            Process server = Process.Start(new ProcessStartInfo("python3", "../../../../../stubs/update-server/serve.py " + UpdateFolder)
+                { UseShellExecute = false, RedirectStandardOutput = true, RedirectStandardInput = true });
+            versionInfoForm.updateServer = server.StandardOutput.ReadLine();
+
+            Settings.ReadFileLangSettings();
+            ManualResetEvent shown = new ManualResetEvent(false);
+            Thread ui = new Thread(() =>
+            {
+                main = new mainForm();
+                main.Show();
+                shown.Set();
+                Application.Run();
+            }) { IsBackground = true };
+            ui.SetApartmentState(ApartmentState.STA);
+            ui.Start();
+            shown.WaitOne();
+            Until(() => (bool)Field("isLoaded"));
+            Ui(() => main.Show());
+        }
+    }
+
+    /// <summary>
+    /// Closes the window as the tray's Exit does, which ends the telemetry watcher and the
+    /// interfaces' threads.
+    /// </summary>
+    public static void Close()
+    {
+        if (main == null)
+            return;
+        mainForm.terminated = true;
+        main.Invoke((Action)(() => main.Close()));
     }
 
     public T Ui<T>(Func<T> f) => (T)Main.Invoke(f);
@@ -75,14 +94,15 @@ public sealed class MainWindow : IDisposable
         messageBoxForm box = Dialog<messageBoxForm>();
         return Ui(() => { box.button1.PerformClick(); return box.label1.Text; });
     }
+}
 
-    public void Dispose()
+/// <summary>Closes the shared main window after the last test class of the collection.</summary>
+[CollectionDefinition("GameEngine")]
+public class GameEngineCollection : ICollectionFixture<GameEngineCollection.End>
+{
+    public sealed class End : IDisposable
     {
-        mainForm.terminated = true;
-        Ui(() => { Main.Close(); Application.ExitThread(); });
-        mainForm.terminated = false;
-        server.Kill();
-        Directory.Delete(UpdateFolder, true);
+        public void Dispose() => MainWindow.Close();
     }
 }
 
@@ -130,7 +150,7 @@ public class DialogTests : IClassFixture<MainWindow>
     [Fact]
     public void PresetCreatedForAGameIsListedAndLoadsTheSameGridBack()
     {
-        string name = "preset" + Guid.NewGuid().ToString("N").Substring(0, 6);
+        string name = "dialogtest";
         w.Ui(() => w.Main.procAxis1aDof1Combo.Text = "42");
         w.Start("presetsButton_Click");
         presetsForm presets = w.Dialog<presetsForm>();
@@ -191,18 +211,30 @@ public class DialogTests : IClassFixture<MainWindow>
             {
                 w.Until(() => (bool)w.Field("gameRunning"));
                 int gamePort = Settings.gameDatas.Find(x => x.gameName == game && x.AxisIndex == 0).gamePort;
-                target.Client.ReceiveTimeout = 5000;
+                // The start is announced before the game's socket is bound: send until one arrives.
+                target.Client.ReceiveTimeout = 300;
                 IPEndPoint from = null;
-                byte[] packet = { 1, 2, 3, 4, 5, 6, 7 };
+                byte[] packet = { 1, 2, 3, 4, 5, 6, 7 }, received = null;
                 using (UdpClient gameSender = new UdpClient())
-                    for (int i = 0; i < 3; i++)
+                    for (int i = 0; i < 30 && received == null; i++)
+                    {
                         gameSender.Send(packet, packet.Length, "127.0.0.1", gamePort);
-                Assert.Equal(packet, target.Receive(ref from));
+                        try
+                        {
+                            received = target.Receive(ref from);
+                        }
+                        catch (SocketException)
+                        {
+                        }
+                    }
+                Assert.Equal(packet, received);
             }
             finally
             {
+                // The session ends once the watcher has also zeroed the values.
                 running.Kill();
-                w.Until(() => !(bool)w.Field("gameRunning"));
+                GameTelemetry telemetry = (GameTelemetry)w.Field("gameTelemetry");
+                w.Until(() => !(bool)typeof(GameTelemetry).GetField("isAnyGameRunning", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(telemetry));
                 plugin.processName = "";
                 Settings.userRedirectDatas.RemoveAll(x => x.gameName == game);
                 Settings.Save();

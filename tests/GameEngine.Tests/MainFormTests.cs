@@ -182,47 +182,46 @@ public class MainFormTests : IClassFixture<MainWindow>
     }
 }
 
-/// <summary>Program.Main on its own thread, as the program starts, with a second copy in the same process.</summary>
+/// <summary>
+/// Program.Main as the program starts, and a second copy in the same process. Mono resumes every
+/// await of the process on its first UI thread, so the program runs there, in a nested loop.
+/// </summary>
 [Collection("GameEngine")]
-public class StartTests
+public class StartTests : IClassFixture<MainWindow>
 {
+    readonly MainWindow w;
+
+    public StartTests(MainWindow w)
+    {
+        this.w = w;
+    }
+
     [Fact]
     public void ProgramOpensTheWindowRefusesASecondCopyAndExitsFromTheTray()
     {
         MethodInfo main = typeof(mainForm).Assembly.GetType("GameEngine.Program").GetMethod("Main", BindingFlags.NonPublic | BindingFlags.Static);
-        Thread first = new Thread(() => main.Invoke(null, null)), second = new Thread(() => main.Invoke(null, null));
-        Application.ThreadException += (s, e) => Console.WriteLine("DEBUGX " + e.Exception);
-        first.SetApartmentState(ApartmentState.STA);
-        first.Start();
+        bool ended = false;
+        w.Main.BeginInvoke((Action)(() => { main.Invoke(null, null); ended = true; }));
         mainForm m = null;
-        Func<Func<object>, object> ui = f => m.Invoke(f);
-        for (int i = 0; i < 150 && !((m = loadingForm.form?.mainForm) != null && m.IsHandleCreated && (bool)ui(() => typeof(mainForm).GetField("isLoaded", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(m))); i++)
-            Thread.Sleep(100);
-        Console.WriteLine("DEBUGX form=" + loadingForm.form + " main=" + loadingForm.form?.mainForm + " handle=" + m?.IsHandleCreated + " lang=" + Settings.language.lang + " term=" + mainForm.terminated);
-        Assert.True((bool)ui(() => m.Visible && !loadingForm.form.Visible));
-        Assert.Equal(File.ReadAllLines(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "SetUp", "Languages", "English.ini")).First(x => x.Contains("$Tools")).Split('=')[1].Trim(), ui(() => m.toolsButton.Text));
+        w.Until(() => (m = loadingForm.form?.mainForm) != null && m.IsHandleCreated && (bool)w.Ui(() => typeof(mainForm).GetField("isLoaded", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(m)));
+        Assert.True(w.Ui(() => m.Visible && !loadingForm.form.Visible));
+        Assert.Equal(File.ReadAllLines(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "SetUp", "Languages", "English.ini")).First(x => x.Contains("$Tools")).Split('=')[1].Trim(), w.Ui(() => m.toolsButton.Text));
 
+        Thread second = new Thread(() => main.Invoke(null, null));
         second.Start();
         Form box = null;
-        for (int i = 0; i < 100 && (box = Application.OpenForms.Cast<Form>().FirstOrDefault(x => x.Text == "2DOF Center")) == null; i++)
-            Thread.Sleep(100);
+        w.Until(() => (box = Application.OpenForms.Cast<Form>().FirstOrDefault(x => x.Text == "2DOF Center")) != null);
         Assert.Contains("already", (string)box.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(box));
         box.Invoke((Action)box.Close);
         Assert.True(second.Join(5000));
 
         // Closing the window only hides it; Exit in the tray menu ends the program.
-        ui(() => { m.Close(); return null; });
-        Assert.False((bool)ui(() => m.Visible));
-        ui(() => { m.contextMenu1.MenuItems[4].PerformClick(); return null; });
-        Assert.True(first.Join(10000));
+        w.Ui(() => m.Close());
+        Assert.False(w.Ui(() => m.Visible));
+        w.Ui(() => m.contextMenu1.MenuItems[4].PerformClick());
         mainForm.terminated = false;
+        w.Until(() => ended);
         GC.Collect();
         GC.WaitForPendingFinalizers();
     }
-}
-
-static class PanelClick
-{
-    /// <summary>A user's click on a panel (OnClick is protected).</summary>
-    public static void InvokeOnClick(this Panel p) => typeof(Control).GetMethod("OnClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(p, new object[] { EventArgs.Empty });
 }
