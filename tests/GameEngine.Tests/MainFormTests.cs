@@ -26,8 +26,8 @@ public class MainFormTests : IClassFixture<MainWindow>
         this.w = w;
     }
 
-    static object Get(object o, string name) =>
-        (o.GetType().GetField(name, All) ?? o.GetType().GetField("_" + name, All) ?? typeof(EventHandlerList).GetNestedType("ListEntry", All).GetField("_" + name, All)).GetValue(o);
+    /// <summary>A private field of the event list (Mono names them with a leading underscore).</summary>
+    static object Get(object o, string name) => (o.GetType().GetField(name, All) ?? o.GetType().GetField("_" + name, All)).GetValue(o);
 
     /// <summary>The handlers attached to a component: its Events list and its own event fields.</summary>
     static IEnumerable<Delegate> Handlers(Component c)
@@ -101,7 +101,7 @@ public class MainFormTests : IClassFixture<MainWindow>
             {
                 m.forceAxis2aDof3Combo.Text = "Wind";
                 m.procAxis2aDof3Combo.Text = "250";
-                ((Panel)w.Field("dirAxis2aDof3Panel")).InvokeOnClick();
+                ((Panel)w.Field("dirAxis2aDof3Panel")).UserClick();
             });
             w.Start("saveAxisButton_Click");
             w.Acknowledge();
@@ -183,45 +183,61 @@ public class MainFormTests : IClassFixture<MainWindow>
 }
 
 /// <summary>
-/// Program.Main as the program starts, and a second copy in the same process. Mono resumes every
-/// await of the process on its first UI thread, so the program runs there, in a nested loop.
+/// Program.Main as the program starts, and a second copy in the same process (named mutexes are
+/// per process under Mono). Mono resumes every await of a process on the first UI thread it had,
+/// so this test runs in a process of its own: this test exe, filtered to it.
 /// </summary>
 [Collection("GameEngine")]
-public class StartTests : IClassFixture<MainWindow>
+public class StartTests
 {
-    readonly MainWindow w;
-
-    public StartTests(MainWindow w)
+    static void Until(Func<bool> done)
     {
-        this.w = w;
+        for (int i = 0; i < 150 && !done(); i++)
+            Thread.Sleep(100);
+        Assert.True(done());
     }
 
     [Fact]
     public void ProgramOpensTheWindowRefusesASecondCopyAndExitsFromTheTray()
     {
+        const string name = "StartTests.ProgramOpensTheWindowRefusesASecondCopyAndExitsFromTheTray";
+        if (Environment.GetEnvironmentVariable("START_TEST") == null)
+        {
+            var psi = new ProcessStartInfo("mono", Path.GetFileName(Application.ExecutablePath) + " -method " + name) { UseShellExecute = false, RedirectStandardOutput = true };
+            psi.EnvironmentVariables["START_TEST"] = "1";
+            Process child = Process.Start(psi);
+            string output = child.StandardOutput.ReadToEnd();
+            child.WaitForExit();
+            Assert.True(child.ExitCode == 0 && output.Contains("Total: 1, Errors: 0, Failed: 0"), output);
+            return;
+        }
         MethodInfo main = typeof(mainForm).Assembly.GetType("GameEngine.Program").GetMethod("Main", BindingFlags.NonPublic | BindingFlags.Static);
-        bool ended = false;
-        w.Main.BeginInvoke((Action)(() => { main.Invoke(null, null); ended = true; }));
+        Thread first = new Thread(() => main.Invoke(null, null)), second = new Thread(() => main.Invoke(null, null));
+        first.SetApartmentState(ApartmentState.STA);
+        first.Start();
         mainForm m = null;
-        w.Until(() => (m = loadingForm.form?.mainForm) != null && m.IsHandleCreated && (bool)w.Ui(() => typeof(mainForm).GetField("isLoaded", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(m)));
-        Assert.True(w.Ui(() => m.Visible && !loadingForm.form.Visible));
-        Assert.Equal(File.ReadAllLines(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "SetUp", "Languages", "English.ini")).First(x => x.Contains("$Tools")).Split('=')[1].Trim(), w.Ui(() => m.toolsButton.Text));
+        Func<Func<object>, object> ui = f => m.Invoke(f);
+        Until(() => (m = loadingForm.form?.mainForm) != null && m.IsHandleCreated && (bool)ui(() => typeof(mainForm).GetField("isLoaded", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(m)));
+        Assert.True((bool)ui(() => m.Visible && !loadingForm.form.Visible));
+        Assert.Equal(File.ReadAllLines(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "SetUp", "Languages", "English.ini")).First(x => x.Contains("$Tools")).Split('=')[1].Trim(), ui(() => m.toolsButton.Text));
 
-        Thread second = new Thread(() => main.Invoke(null, null));
         second.Start();
         Form box = null;
-        w.Until(() => (box = Application.OpenForms.Cast<Form>().FirstOrDefault(x => x.Text == "2DOF Center")) != null);
+        Until(() => (box = Application.OpenForms.Cast<Form>().FirstOrDefault(x => x.Text == "2DOF Center")) != null);
         Assert.Contains("already", (string)box.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(box));
         box.Invoke((Action)box.Close);
         Assert.True(second.Join(5000));
 
         // Closing the window only hides it; Exit in the tray menu ends the program.
-        w.Ui(() => m.Close());
-        Assert.False(w.Ui(() => m.Visible));
-        w.Ui(() => m.contextMenu1.MenuItems[4].PerformClick());
-        mainForm.terminated = false;
-        w.Until(() => ended);
-        GC.Collect();
-        GC.WaitForPendingFinalizers();
+        ui(() => { m.Close(); return null; });
+        Assert.False((bool)ui(() => m.Visible));
+        ui(() => { m.contextMenu1.MenuItems[4].PerformClick(); return null; });
+        Assert.True(first.Join(10000));
     }
+}
+
+static class PanelClick
+{
+    /// <summary>A user's click on a panel (OnClick is protected).</summary>
+    public static void UserClick(this Panel p) => typeof(Control).GetMethod("OnClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(p, new object[] { EventArgs.Empty });
 }
