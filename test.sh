@@ -10,9 +10,13 @@ passed=0; failed=0; rc=0; preload=$PWD/stubs/controller/libptyioctl.so
 for exe in tests/*/bin/Debug/net48/*.Tests.exe; do
   out=$(cd "$(dirname "$exe")" && LD_PRELOAD=$preload timeout 900 xvfb-run -a mono "$(basename "$exe")" 2>&1); code=$?
   echo "$out"
-  [ $code -ne 0 ] && rc=1
-  t=$(echo "$out" | grep -o 'Total: [0-9]*' | tail -1 | grep -o '[0-9]*'); f=$(echo "$out" | grep -o 'Failed: [0-9]*' | tail -1 | grep -o '[0-9]*')
-  passed=$((passed + ${t:-0} - ${f:-0})); failed=$((failed + ${f:-0}))
+  # Judged by the runner's summary: Mono may abort while an exe shuts down after its summary
+  # (xunit's exit timer), which gives a non-zero code although every test ran and passed.
+  sum=$(echo "$out" | grep -o 'Total: [0-9]*, Errors: [0-9]*, Failed: [0-9]*' | tail -1)
+  t=$(echo "$sum" | cut -d' ' -f2 | tr -d ,); e=$(echo "$sum" | cut -d' ' -f4 | tr -d ,); f=$(echo "$sum" | cut -d' ' -f6)
+  if [ -z "$sum" ]; then echo "$exe: no summary (exit code $code)"; rc=1; f=1; t=1; e=0; fi
+  [ $((e + f)) -ne 0 ] && rc=1
+  passed=$((passed + t - f - e)); failed=$((failed + f + e))
 done
 echo "$passed passed, $failed failed"
 exit $rc

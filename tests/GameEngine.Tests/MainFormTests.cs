@@ -40,6 +40,9 @@ public class MainFormTests : IClassFixture<MainWindow>
         return list.Where(d => d != null).SelectMany(d => d.GetInvocationList());
     }
 
+    /// <summary>The user picks a game in gameCombo (wind games carry a ✱).</summary>
+    void Choose(string game) => w.Ui(() => w.Main.gameCombo.SelectedIndex = w.Main.gameCombo.Items.Cast<object>().ToList().FindIndex(x => x.ToString().Replace("✱", "") == game));
+
     static string Caption(string lang, string key) =>
         File.ReadAllLines(Path.Combine(dir, "SetUp", "Languages", lang + ".ini")).First(x => x.Contains(key)).Split('=')[1].Trim();
 
@@ -90,11 +93,10 @@ public class MainFormTests : IClassFixture<MainWindow>
     {
         mainForm m = w.Main;
         string game = Settings.plugins[0].gameName;
-        Action<string> choose = g => w.Ui(() => m.gameCombo.SelectedIndex = m.gameCombo.Items.Cast<object>().ToList().FindIndex(x => x.ToString().Replace("✱", "") == g));
         Func<object> cell = () => w.Ui(() => new { proc = m.procAxis2aDof3Combo.Text, force = m.forceAxis2aDof3Combo.Text, dir = ((Panel)w.Field("dirAxis2aDof3Panel")).BackColor });
         AxisDofData stored = Settings.gameAxes.Where(x => x.gameName == game && x.AxisIndex == 0).ElementAt(8);
         var old = new { stored.Proc, stored.Force, stored.Dir };
-        choose(game);
+        Choose(game);
         try
         {
             w.Ui(() =>
@@ -105,9 +107,9 @@ public class MainFormTests : IClassFixture<MainWindow>
             });
             w.Start("saveAxisButton_Click");
             w.Acknowledge();
-            choose("-");
+            Choose("-");
             Assert.Equal("-", w.Ui(() => m.procAxis2aDof3Combo.Text));
-            choose(game);
+            Choose(game);
             Assert.Equal(new { proc = "250", force = "Wind", dir = System.Drawing.Color.DodgerBlue }.ToString(), cell().ToString());
 
             w.Ui(() => Invoke(m, "resetButton_Click"));
@@ -180,6 +182,114 @@ public class MainFormTests : IClassFixture<MainWindow>
             controller.WaitForExit();
         }
     }
+
+    [Fact]
+    public void PatchButtonPatchesAGameWithoutAFolderAndAnAllowedUserUnpatchesIt()
+    {
+        const string game = "MFS2020";
+        mainForm m = w.Main;
+        Directory.CreateDirectory("SetUp/Plugins");
+        File.Copy(Path.Combine(dir, "../../../../../001_GameEngine/src/bin/Debug/net48/SetUp/Plugins", game + "_GamePlugin.dll"), "SetUp/Plugins/" + game + "_GamePlugin.dll", true);
+        Func<Plugin> plugin = () => Settings.plugins.Find(p => p.gameName == game);
+        Func<string> saved = () => { Settings.Load().Wait(); return plugin().path + "|" + plugin().processName; };
+        Func<object[]> button = () => w.Ui(() => new object[] { m.patchGameButton.Text, m.patchGameButton.Visible, ((List<int>)w.Field("redIndexesGameCombo")).Contains(m.gameCombo.SelectedIndex) });
+        var old = new { plugin().path, plugin().processName };
+        plugin().path = "";
+        try
+        {
+            Choose("-");
+            Choose(game);
+            w.Ui(() => m.patchGameButton.UserClick());
+            Assert.Equal(" |FlightSimulator", saved());
+            Assert.Equal(new object[] { "Удалить", false, false }, button());
+
+            // The admin lets users unpatch it; the user comes back to the game.
+            w.Ui(() => ((CheckBox)w.Field("mayDeletePatchCheck")).Checked = true);
+            Choose("-");
+            Choose(game);
+            Assert.Equal(new object[] { "Удалить", true, false }, button());
+            w.Ui(() => m.patchGameButton.UserClick());
+            Assert.Equal("|", saved());
+            Assert.Equal(new object[] { "Настроить", true, true }, button());
+        }
+        finally
+        {
+            Settings.mayDeletePatchGames.Remove(game);
+            plugin().path = old.path;
+            plugin().processName = old.processName;
+            Settings.Save();
+        }
+    }
+
+    [Fact]
+    public void ChoosingAPlatformModelChecksOnlyItsBoxAndIsSaved()
+    {
+        mainForm m = w.Main;
+        CustomCheckBox[] boxes = { m.model2DofCheck, m.model2DoftlCheck, m.model3DofCheck, m.model4DofCheck, m.model6DofCheck };
+        int model = Settings.modelPlatform;
+        try
+        {
+            w.Ui(() => m.model3DofCheck.UserClick());
+            Assert.Equal(new[] { false, false, true, false, false }, w.Ui(() => boxes.Select(c => c.Checked).ToArray()));
+            Settings.modelPlatform = 0;
+            Settings.Load().Wait();
+            Assert.Equal((int)ModPl.plM3, Settings.modelPlatform);
+        }
+        finally
+        {
+            if (model < boxes.Length)
+                w.Ui(() => boxes[model].UserClick());
+            Settings.modelPlatform = model;
+            Settings.Save();
+        }
+    }
+
+    [Fact]
+    public void OptionsChangeTheSettingsAndAreSaved()
+    {
+        mainForm m = w.Main;
+        object[] old = { Settings.shutdownValue, Settings.listenLocalPackets, Settings.logging, Settings.redirectPort }, changed = { 30, !Settings.listenLocalPackets, !Settings.logging, 4455 };
+        Action<object[]> set = v => w.Ui(() =>
+        {
+            m.shutdownCentNumeric.Value = (int)v[0];
+            m.listenLocalCheck.Checked = (bool)v[1];
+            m.logCheck.Checked = (bool)v[2];
+            ((TextBox)w.Field("redirectPortText")).Text = v[3].ToString();
+        });
+        try
+        {
+            set(changed);
+            Settings.Load().Wait();
+            Assert.Equal(changed, new object[] { Settings.shutdownValue, Settings.listenLocalPackets, Settings.logging, Settings.redirectPort });
+        }
+        finally
+        {
+            set(old);
+        }
+    }
+
+    [Fact]
+    public void GameDescriptionShowsThePictureOfEachButton()
+    {
+        mainForm m = w.Main;
+        string second = Path.Combine(dir, "SetUp", "Helps", "Images", "RBR", "2.jpg");
+        new System.Drawing.Bitmap(40, 20).Save(second, System.Drawing.Imaging.ImageFormat.Jpeg);
+        Func<System.Drawing.Size> shown = () => w.Ui(() => ((PictureBox)w.Field("helpGamePicture")).BackgroundImage.Size);
+        try
+        {
+            Choose("RBR");
+            w.Ui(() => m.button6.UserClick());
+            Assert.Equal(new System.Drawing.Size(546, 296), shown());
+            Assert.True(w.Ui(() => m.descGameButton2.Visible && !m.descGameButton3.Visible));
+            w.Ui(() => m.descGameButton2.UserClick());
+            Assert.Equal(new System.Drawing.Size(40, 20), shown());
+        }
+        finally
+        {
+            File.Delete(second);
+            Choose("-");
+        }
+    }
 }
 
 /// <summary>
@@ -238,6 +348,6 @@ public class StartTests
 
 static class PanelClick
 {
-    /// <summary>A user's click on a panel (OnClick is protected).</summary>
-    public static void UserClick(this Panel p) => typeof(Control).GetMethod("OnClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(p, new object[] { EventArgs.Empty });
+    /// <summary>A user's click on a panel or box (OnClick is protected).</summary>
+    public static void UserClick(this Control c) => typeof(Control).GetMethod("OnClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(c, new object[] { EventArgs.Empty });
 }
