@@ -133,7 +133,8 @@ public class DialogTests : IClassFixture<MainWindow>
             form.antirollText.Text = "x";
             form.button1.PerformClick();
         });
-        Assert.Equal("✱  5 7 0 0 0 0 6000 0", w.Ui(() => flt.Text));
+        // The handler writes the text once the modal loop has returned.
+        w.Until(() => w.Ui(() => flt.Text) == "✱  5 7 0 0 0 0 6000 0");
 
         w.Start("fltAxis1aDof1Button_Click", flt);
         form = w.Dialog<filterForm>();

@@ -126,21 +126,11 @@ public class MainFormTests : IClassFixture<MainWindow>
 
     static void Invoke(mainForm m, string handler) => typeof(mainForm).GetMethod(handler, All).Invoke(m, new object[] { null, EventArgs.Empty });
 
-    static string LastFrame(string log)
-    {
-        string line = File.ReadAllLines(log).LastOrDefault(x => x.Contains("[")) ?? "";
-        return line.Substring(line.LastIndexOf('[') + 1);
-    }
-
     [Fact]
     public void OutputTestWritesFramesToTheControllerAndTurnOffEasesToCentre()
     {
-        Assert.Contains("libptyioctl.so", Environment.GetEnvironmentVariable("LD_PRELOAD") ?? "");
         string log = Path.Combine(dir, "COM3.window.log");
-        File.Delete(log);
-        Process controller = Process.Start(new ProcessStartInfo("python3", Path.Combine(dir, "../../../../../stubs/controller/controller.py") + " " + dir + " --log " + log)
-            { UseShellExecute = false, RedirectStandardOutput = true });
-        controller.StandardOutput.ReadLine();
+        Process controller = ModelTests.StartController(log);
         mainForm m = w.Main;
         InterfaceSerialData main = Settings.interfaces[0], saved = (InterfaceSerialData)typeof(object).GetMethod("MemberwiseClone", All).Invoke(main, null);
         int model = Settings.modelPlatform;
@@ -159,15 +149,15 @@ public class MainFormTests : IClassFixture<MainWindow>
             Assert.Equal("3", main.comPort);
             w.Ui(() => Invoke(m, "turnOnTestButton_Click"));
             Thread.Sleep(500);
-            Assert.Equal("7F7F]", LastFrame(log));
+            Assert.Equal("7F7F]", ModelTests.LastFrame(log));
             w.Ui(() => ((CustomTrackBar)w.Field("rollTestTrack")).Value = 200);
             Thread.Sleep(500);
-            string moved = LastFrame(log);
+            string moved = ModelTests.LastFrame(log);
             Assert.NotEqual("7F7F]", moved);
 
             w.Ui(() => Invoke(m, "turnOnTestButton_Click"));
             w.Until(() => !m.serialInterface0.isComPortOpened());
-            Assert.Equal("7F7F]", LastFrame(log));
+            Assert.Equal("7F7F]", ModelTests.LastFrame(log));
             // Eased back step by step, not sent to the centre at once.
             Assert.True(File.ReadAllLines(log).SkipWhile(x => !x.EndsWith(moved)).Select(x => x.Substring(x.LastIndexOf('['))).Distinct().Count() > 10);
         }
