@@ -1,10 +1,9 @@
-using System.Drawing;
 using System.Windows.Forms;
 
 namespace GameEngine
 {
     /// <summary>
-    /// A double-buffered Label that wraps long text inside its bounds, drawn in OnPaint.
+    /// A double-buffered Label (a Label wraps long text inside its bounds).
     /// </summary>
     public class CustomLabel : Label
     {
@@ -12,11 +11,6 @@ namespace GameEngine
         {
             SetStyle(ControlStyles.AllPaintingInWmPaint, true);
             SetStyle(ControlStyles.OptimizedDoubleBuffer, true);
-        }
-
-        protected override void OnPaint(PaintEventArgs e)
-        {
-            e.Graphics.DrawString(Text, Font, new SolidBrush(ForeColor), ClientRectangle);
         }
     }
 }

@@ -18,9 +18,7 @@ namespace GameEngine
 
         public int Minimum { get; set; } = 0;
         public int Maximum { get; set; } = 100;
-        public Color LineColor { get; set; } = Color.FromArgb(66, 73, 97);
-        public Color FillColor { get; set; } = Color.FromArgb(0, 123, 248);
-        public Color ThumbColor { get; set; } = Color.White;
+        private static readonly Color lineColor = Color.FromArgb(66, 73, 97), fillColor = Color.FromArgb(0, 123, 248);
 
         private int value = 0;
         private bool mouseDown = false;
@@ -74,13 +72,13 @@ namespace GameEngine
         {
             e.Graphics.SmoothingMode = SmoothingMode.HighQuality;
             int y = Height / 2, x = ThumbX();
-            Color fill = Enabled ? FillColor : Color.Gray;
+            Color fill = Enabled ? fillColor : Color.Gray;
             using (GraphicsPath gp = CustomButton.RoundedRect(new Rectangle(thumb / 2, y - 2, Width - thumb, 4), 2))
-                e.Graphics.FillPath(new SolidBrush(LineColor), gp);
+                e.Graphics.FillPath(new SolidBrush(lineColor), gp);
             if (x > 0)
                 using (GraphicsPath gp = CustomButton.RoundedRect(new Rectangle(thumb / 2, y - 2, x, 4), 2))
                     e.Graphics.FillPath(new SolidBrush(fill), gp);
-            e.Graphics.FillEllipse(new SolidBrush(ThumbColor), x, y - thumb / 2, thumb - 1, thumb - 1);
+            e.Graphics.FillEllipse(Brushes.White, x, y - thumb / 2, thumb - 1, thumb - 1);
             e.Graphics.DrawEllipse(new Pen(fill, 2), x + 1, y - thumb / 2 + 1, thumb - 3, thumb - 3);
             base.OnPaint(e);
         }

@@ -4,7 +4,7 @@ using System.Windows.Forms;
 namespace GameEngine
 {
     /// <summary>
-    /// Asks a preset's name (used as its file name); OK only once a name is typed.
+    /// Asks a preset's name (used as its file name).
     /// </summary>
     public class createPresetsForm : Form
     {
@@ -16,9 +16,8 @@ namespace GameEngine
         {
             label1 = new Label { Bounds = new Rectangle(10, 12, 280, 20) };
             presetNameText = new TextBox { Bounds = new Rectangle(10, 35, 280, 20) };
-            button1 = new Button { Bounds = new Rectangle(100, 70, 90, 28), DialogResult = DialogResult.OK, Enabled = false };
+            button1 = new Button { Bounds = new Rectangle(100, 70, 90, 28), DialogResult = DialogResult.OK };
             button2 = new Button { Bounds = new Rectangle(200, 70, 90, 28), DialogResult = DialogResult.Cancel };
-            presetNameText.TextChanged += (s, e) => button1.Enabled = presetNameText.Text.Trim() != "";
             Controls.AddRange(new Control[] { label1, presetNameText, button1, button2 });
 
             AcceptButton = button1;

@@ -71,7 +71,6 @@ namespace GameEngine
 
             button1 = new Button { Bounds = new Rectangle(385, 308, 90, 28), DialogResult = DialogResult.OK };
             button2 = new Button { Bounds = new Rectangle(485, 308, 90, 28), DialogResult = DialogResult.Cancel };
-            button1.Click += button1_Click;
             Controls.AddRange(new Control[] { button1, button2 });
 
             AcceptButton = button1;
@@ -81,18 +80,6 @@ namespace GameEngine
             MaximizeBox = MinimizeBox = false;
             ShowInTaskbar = false;
             StartPosition = FormStartPosition.CenterParent;
-        }
-
-        /// <summary>
-        /// mainForm converts the texts to numbers, so a text that is not a whole number takes its
-        /// track's value.
-        /// </summary>
-        private void button1_Click(object sender, EventArgs e)
-        {
-            int v;
-            for (int i = 0; i < texts.Length; i++)
-                if (!int.TryParse(texts[i].Text, out v))
-                    texts[i].Text = tracks[i].Value.ToString();
         }
     }
 }

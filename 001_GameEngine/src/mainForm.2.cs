@@ -348,6 +348,18 @@ namespace GameEngine
         int countForAdminWindow = 0;
         int lastTickForAdmin = 0;
 
+        private void pictureBox1_Click(object sender, EventArgs e)
+        {
+            // Five clicks on the logo, each within a second of the last, open the admin password window.
+            countForAdminWindow = Environment.TickCount - lastTickForAdmin < 1000 ? countForAdminWindow + 1 : 1;
+            lastTickForAdmin = Environment.TickCount;
+            if (countForAdminWindow == 5)
+            {
+                countForAdminWindow = 0;
+                menuItemAdminMode_Click(sender, e);
+            }
+        }
+
         private System.ComponentModel.IContainer components = null;
 
         private void menuItemAdminMode_Click(object sender, EventArgs e)

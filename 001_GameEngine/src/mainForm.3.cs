@@ -517,7 +517,7 @@ namespace GameEngine {
                         }
                     }
                 }
-                if (index == (int)Inters.second && serialInterface1 != null) {
+                if (index == (int)Inters.second) {
                     if (serialInterface1 != null) {
                         serialInterface1.stopComPort();
                         Thread.Sleep(50);
@@ -527,7 +527,7 @@ namespace GameEngine {
                     } else if (comCombo.Text != "-" && bitsCombo.Text != "-" && dataCombo.Text != "-" && stopCombo.Text != "-")
                         serialInterface1 = new SerialInterface(Settings.interfaces[(int)Inters.second], gameTelemetry, (int)Inters.second);
                 }
-                if (index == (int)Inters.third && serialInterface2 != null) {
+                if (index == (int)Inters.third) {
                     if (serialInterface2 != null) {
                         serialInterface2.stopComPort();
                         Thread.Sleep(50);
@@ -537,7 +537,7 @@ namespace GameEngine {
                     } else if (comCombo.Text != "-" && bitsCombo.Text != "-" && dataCombo.Text != "-" && stopCombo.Text != "-")
                         serialInterface2 = new SerialInterface(Settings.interfaces[(int)Inters.third], gameTelemetry, (int)Inters.third);
                 }
-                if (index == (int)Inters.fourth && serialInterface3 != null) {
+                if (index == (int)Inters.fourth) {
                     if (serialInterface3 != null) {
                         serialInterface3.stopComPort();
                         Thread.Sleep(50);
@@ -547,7 +547,7 @@ namespace GameEngine {
                     } else if (comCombo.Text != "-" && bitsCombo.Text != "-" && dataCombo.Text != "-" && stopCombo.Text != "-")
                         serialInterface3 = new SerialInterface(Settings.interfaces[(int)Inters.fourth], gameTelemetry, (int)Inters.fourth);
                 }
-                if (index == (int)Inters.fifth && serialInterface4 != null) {
+                if (index == (int)Inters.fifth) {
                     if (serialInterface4 != null) {
                         serialInterface4.stopComPort();
                         Thread.Sleep(50);
@@ -557,7 +557,7 @@ namespace GameEngine {
                     } else if (comCombo.Text != "-" && bitsCombo.Text != "-" && dataCombo.Text != "-" && stopCombo.Text != "-")
                         serialInterface4 = new SerialInterface(Settings.interfaces[(int)Inters.fifth], gameTelemetry, (int)Inters.fifth);
                 }
-                if (index == (int)Inters.sixth && serialInterface5 != null) {
+                if (index == (int)Inters.sixth) {
                     if (serialInterface5 != null) {
                         serialInterface5.stopComPort();
                         Thread.Sleep(50);
@@ -567,7 +567,7 @@ namespace GameEngine {
                     } else if (comCombo.Text != "-" && bitsCombo.Text != "-" && dataCombo.Text != "-" && stopCombo.Text != "-")
                         serialInterface5 = new SerialInterface(Settings.interfaces[(int)Inters.sixth], gameTelemetry, (int)Inters.sixth);
                 }
-                if (index == (int)Inters.seventh && serialInterface6 != null) {
+                if (index == (int)Inters.seventh) {
                     if (serialInterface6 != null) {
                         serialInterface6.stopComPort();
                         Thread.Sleep(50);
@@ -577,7 +577,7 @@ namespace GameEngine {
                     } else if (comCombo.Text != "-" && bitsCombo.Text != "-" && dataCombo.Text != "-" && stopCombo.Text != "-")
                         serialInterface6 = new SerialInterface(Settings.interfaces[(int)Inters.seventh], gameTelemetry, (int)Inters.seventh);
                 }
-                if (index == (int)Inters.eighth && serialInterface7 != null) {
+                if (index == (int)Inters.eighth) {
                     if (serialInterface7 != null) {
                         serialInterface7.stopComPort();
                         Thread.Sleep(50);
@@ -587,7 +587,7 @@ namespace GameEngine {
                     } else if (comCombo.Text != "-" && bitsCombo.Text != "-" && dataCombo.Text != "-" && stopCombo.Text != "-")
                         serialInterface7 = new SerialInterface(Settings.interfaces[(int)Inters.eighth], gameTelemetry, (int)Inters.eighth);
                 }
-                if (index == (int)Inters.ninth && serialInterface8 != null) {
+                if (index == (int)Inters.ninth) {
                     if (serialInterface8 != null) {
                         serialInterface8.stopComPort();
                         Thread.Sleep(50);
@@ -595,7 +595,7 @@ namespace GameEngine {
                             serialInterface8.Free();
                         else serialInterface8.startComPort(true, true);
                     } else if (comCombo.Text != "-" && bitsCombo.Text != "-" && dataCombo.Text != "-" && stopCombo.Text != "-")
-                        serialInterface8 = new SerialInterface(Settings.interfaces[(int)Inters.eighth], gameTelemetry, (int)Inters.ninth);
+                        serialInterface8 = new SerialInterface(Settings.interfaces[(int)Inters.ninth], gameTelemetry, (int)Inters.ninth);
                 }
             }
         }

@@ -342,9 +342,9 @@ namespace GameEngine
 		{
 			string game = gameCombo.Text.Replace("✱", "");
 			// Plugins are found by naming convention: SetUp\Plugins\<game>_GamePlugin.dll must
-			// contain the type <game>_GamePlugin.GamePlugin. The path is relative, so it resolves
-			// against the current working directory.
-			object obj = Assembly.LoadFrom("SetUp\\Plugins\\" + game + "_GamePlugin.dll");
+			// contain the type <game>_GamePlugin.GamePlugin, in the program's folder as GameTelemetry
+			// loads it.
+			object obj = Assembly.LoadFrom(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "SetUp", "Plugins", game + "_GamePlugin.dll"));
 			string text = game + "_GamePlugin.GamePlugin";
 			Type type = ((Assembly)obj).GetType(text);
 			Game_PluginAPI.IPlugin_Game plugin_game = (Game_PluginAPI.IPlugin_Game)Activator.CreateInstance(type);

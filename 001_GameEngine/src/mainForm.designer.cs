@@ -468,6 +468,8 @@ namespace GameEngine
         private void langCombo_SelectedIndexChanged(object sender, EventArgs e)
         {
             Settings.language.SetLanguage(langCombo.Text);
+            // The games' help texts are read again in the new language.
+            Settings.LoadGameSettings();
             Settings.language.LoadLanguageToMainForm(this);
             contextMenu1.MenuItems[0].Text = Settings.language.Menu_Open_GameEngine;
             contextMenu1.MenuItems[1].Text = Settings.language.Menu_Tuning_center;

@@ -168,8 +168,10 @@ namespace MFS2020_GamePlugin
         {
             uint num;
             int num2;
-            // stop closed the client and set terminated: a later game session starts afresh.
+            // stop closed the client and set terminated: a later game session starts afresh,
+            // without the last session's sim data.
             terminated = false;
+            SimData = new SimDataStructure();
             UDPClient = new UdpClient();
             UDPConnected = false;
             try

@@ -8,7 +8,6 @@ namespace IWshRuntimeLibrary
 {
     public interface IWshShortcut
     {
-        string FullName { get; }
         string TargetPath { get; set; }
         string WorkingDirectory { get; set; }
         string Description { get; set; }
@@ -19,19 +18,19 @@ namespace IWshRuntimeLibrary
     {
         public object CreateShortcut(string PathLink)
         {
-            return new Shortcut { FullName = PathLink };
+            return new Shortcut { pathLink = PathLink };
         }
 
         class Shortcut : IWshShortcut
         {
-            public string FullName { get; set; }
+            public string pathLink;
             public string TargetPath { get; set; } = "";
             public string WorkingDirectory { get; set; } = "";
             public string Description { get; set; } = "";
 
             public void Save()
             {
-                File.WriteAllLines(FullName, new[] { "Target=" + TargetPath, "WorkingDirectory=" + WorkingDirectory, "Description=" + Description });
+                File.WriteAllLines(pathLink, new[] { "Target=" + TargetPath, "WorkingDirectory=" + WorkingDirectory, "Description=" + Description });
             }
         }
     }

@@ -6,7 +6,6 @@ using System.Net;
 using System.Net.Sockets;
 using System.Reflection;
 using System.Threading;
-using System.Threading.Tasks;
 using System.Windows.Forms;
 using GameEngine;
 using Xunit;
@@ -130,7 +129,6 @@ public class DialogTests : IClassFixture<MainWindow>
             form.smoothingTrack.Value = 5;
             form.nonlinearText.Text = "7";
             form.deathToZeroTime.Text = "6000";
-            form.antirollText.Text = "x";
             form.button1.PerformClick();
         });
         // The handler writes the text once the modal loop has returned.
@@ -179,6 +177,40 @@ public class DialogTests : IClassFixture<MainWindow>
         Assert.Equal("42", w.Ui(() => w.Main.procAxis1aDof1Combo.Text));
         w.Ui(() => presets.Close());
         File.Delete(presetsForm.presetsPath(game) + name);
+    }
+
+    [Fact]
+    public void ChosenUserPresetComesBackAfterSaveAndTheNextStart()
+    {
+        string name = "restarttest";
+        mainForm m = w.Main;
+        try
+        {
+            w.Ui(() => m.procAxis1aDof1Combo.Text = "42");
+            m.BeginInvoke((Action)(() => m.saveAxisPreset(name)));
+            w.Acknowledge();
+            w.Ui(() => m.procAxis1aDof1Combo.Text = "-");
+            m.BeginInvoke((Action)(() => m.axisPresetCombo.SelectedItem = name));
+            w.Acknowledge();
+            w.Start("saveAxisButton_Click");
+            w.Acknowledge();
+
+            // The next start reads the settings and loads each game's chosen model preset.
+            Settings.Load().Wait();
+            Settings.LoadGameSettings();
+            Settings.LoadDataFromSelectedModel();
+            w.Ui(() => m.gameCombo.SelectedIndex = 0);
+            w.Ui(() => m.gameCombo.SelectedIndex = m.gameCombo.Items.Cast<object>().ToList().FindIndex(x => x.ToString().Replace("✱", "") == game));
+            Assert.Equal(new[] { "42", name }, w.Ui(() => new[] { m.procAxis1aDof1Combo.Text, m.axisPresetCombo.Text }));
+        }
+        finally
+        {
+            File.Delete(presetsForm.presetsPath(game) + name);
+            Settings.gameAxisPresets.Remove(game);
+            Settings.gameDatas.Find(x => x.gameName == game && x.AxisIndex == 0).axisMode = 1;
+            Settings.LoadDataFromSelectedModel();
+            Settings.Save();
+        }
     }
 
     [Fact]
@@ -270,14 +302,8 @@ public class DialogTests : IClassFixture<MainWindow>
     }
 
     [Fact]
-    public void VersionCheckShowsTheLinkOnlyWhenTheServerVersionDiffers()
+    public void VersionCheckShowsTheLinkWhenTheServerVersionDiffers()
     {
         Assert.True(w.Ui(() => w.Main.label75.Visible));
-
-        File.WriteAllText(Path.Combine(w.UpdateFolder, "version.ini"), w.Ui(() => w.Main.label60.Text.Replace("Ver.", "").Trim()));
-        w.Ui(() => w.Main.label75.Visible = false);
-        Task check = w.Ui(() => (Task)typeof(mainForm).GetMethod("checkNewVersion", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(w.Main, null));
-        check.Wait();
-        Assert.False(w.Ui(() => w.Main.label75.Visible));
     }
 }

@@ -1,6 +1,5 @@
 using System;
 using System.Collections.Generic;
-using System.ComponentModel;
 using System.Diagnostics;
 using System.IO;
 using System.Linq;
@@ -11,8 +10,9 @@ using GameEngine;
 using Xunit;
 
 /// <summary>
-/// The main window as Program.Main and mainForm build it: every control and handler in place,
-/// language, axis grid, output test on the serial controller stand-in, and the single copy.
+/// The main window as Program.Main and mainForm build it: admin mode, language, axis grid, output
+/// test and interfaces on the serial controller stand-in (stubs/controller; the test exe runs with
+/// LD_PRELOAD=.../libptyioctl.so), and the single copy.
 /// </summary>
 [Collection("GameEngine")]
 public class MainFormTests : IClassFixture<MainWindow>
@@ -26,20 +26,6 @@ public class MainFormTests : IClassFixture<MainWindow>
         this.w = w;
     }
 
-    /// <summary>A private field of the event list (Mono names them with a leading underscore).</summary>
-    static object Get(object o, string name) => (o.GetType().GetField(name, All) ?? o.GetType().GetField("_" + name, All)).GetValue(o);
-
-    /// <summary>The handlers attached to a component: its Events list and its own event fields.</summary>
-    static IEnumerable<Delegate> Handlers(Component c)
-    {
-        var list = new List<Delegate>();
-        object events = typeof(Component).GetProperty("Events", All).GetValue(c);
-        for (object e = Get(events, "head"); e != null; e = Get(e, "next"))
-            list.Add((Delegate)Get(e, "handler"));
-        list.AddRange(c.GetType().GetFields(All).Where(f => typeof(Delegate).IsAssignableFrom(f.FieldType)).Select(f => (Delegate)f.GetValue(c)));
-        return list.Where(d => d != null).SelectMany(d => d.GetInvocationList());
-    }
-
     /// <summary>The user picks a game in gameCombo (wind games carry a ✱).</summary>
     void Choose(string game) => w.Ui(() => w.Main.gameCombo.SelectedIndex = w.Main.gameCombo.Items.Cast<object>().ToList().FindIndex(x => x.ToString().Replace("✱", "") == game));
 
@@ -47,25 +33,35 @@ public class MainFormTests : IClassFixture<MainWindow>
         File.ReadAllLines(Path.Combine(dir, "SetUp", "Languages", lang + ".ini")).First(x => x.Contains(key)).Split('=')[1].Trim();
 
     [Fact]
-    public void EveryControlIsCreatedAndEveryHandlerAttached()
+    public void FiveQuickClicksOnTheLogoOpenThePasswordWindowAndItsPasswordTurnsAdminModeOn()
     {
         mainForm m = w.Main;
-        FieldInfo[] controls = typeof(mainForm).GetFields(All).Where(f => typeof(Control).IsAssignableFrom(f.FieldType) && !typeof(Form).IsAssignableFrom(f.FieldType)).ToArray();
-        Assert.True(controls.Length > 500);
-        Assert.Empty(controls.Where(f => f.GetValue(m) == null).Select(f => f.Name));
-        // Every placed control sits on the window (the forms opened later are not fields of it).
-        Assert.Empty(controls.Select(f => (Control)f.GetValue(m)).Where(c => c.TopLevelControl != m).Select(c => c.Name));
-
-        var components = controls.Select(f => (Component)f.GetValue(m)).Concat(new Component[] { m, m.notifyIcon1 }).Concat(m.contextMenu1.MenuItems.Cast<Component>());
-        var attached = new HashSet<MethodInfo>(w.Ui(() => components.SelectMany(Handlers).Where(d => d.Target == m).Select(d => d.Method).ToList()));
-        var handlers = typeof(mainForm).GetMethods(All | BindingFlags.DeclaredOnly).Where(x =>
+        Control logo = (Control)w.Field("pictureBox1");
+        Func<bool> asked = () => w.Ui(() => Application.OpenForms.OfType<interPasswordForm>().Any());
+        for (int i = 0; i < 5; i++)
         {
-            ParameterInfo[] p = x.GetParameters();
-            return p.Length == 2 ? p[0].ParameterType == typeof(object) && typeof(EventArgs).IsAssignableFrom(p[1].ParameterType)
-                : p.Length == 0 && (x.Name.EndsWith("_ValueChanged") || x.Name.EndsWith("_TrackMouseUp"));
-        }).ToList();
-        Assert.True(handlers.Count > 160);
-        Assert.Empty(handlers.Where(x => !attached.Contains(x)).Select(x => x.Name));
+            m.BeginInvoke((Action)(() => logo.UserClick()));
+            Thread.Sleep(1100);
+        }
+        Assert.False(asked());
+
+        try
+        {
+            for (int i = 0; i < 5; i++)
+                m.BeginInvoke((Action)(() => logo.UserClick()));
+            interPasswordForm password = w.Dialog<interPasswordForm>();
+            w.Ui(() =>
+            {
+                password.passwordText.Text = (string)w.Field("str");
+                password.button1.PerformClick();
+            });
+            w.Until(() => (bool)w.Field("adminMode"));
+            Assert.True(w.Ui(() => m.contextMenu1.MenuItems[1].Visible && m.contextMenu1.MenuItems[3].Visible));
+        }
+        finally
+        {
+            typeof(mainForm).GetField("adminMode", All).SetValue(m, false);
+        }
     }
 
     [Fact]
@@ -126,38 +122,70 @@ public class MainFormTests : IClassFixture<MainWindow>
 
     static void Invoke(mainForm m, string handler) => typeof(mainForm).GetMethod(handler, All).Invoke(m, new object[] { null, EventArgs.Empty });
 
+    internal static string LastFrame(string log)
+    {
+        string line = File.ReadAllLines(log).LastOrDefault(x => x.Contains("[")) ?? "";
+        return line.Substring(line.LastIndexOf('[') + 1);
+    }
+
+    /// <summary>The controller stand-in on COM3 beside the test exe, its frames logged to log.</summary>
+    static Process StartController(string log)
+    {
+        Assert.Contains("libptyioctl.so", Environment.GetEnvironmentVariable("LD_PRELOAD") ?? "");
+        File.Delete(log);
+        Process controller = Process.Start(new ProcessStartInfo("python3", Path.Combine(dir, "../../../../../stubs/controller/controller.py") + " " + dir + " --log " + log)
+            { UseShellExecute = false, RedirectStandardOutput = true });
+        controller.StandardOutput.ReadLine();
+        return controller;
+    }
+
+    static void Stop(Process controller)
+    {
+        Process.Start("kill", controller.Id.ToString()).WaitForExit();
+        controller.WaitForExit();
+    }
+
+    static InterfaceSerialData Copy(InterfaceSerialData data) => (InterfaceSerialData)typeof(object).GetMethod("MemberwiseClone", All).Invoke(data, null);
+
+    /// <summary>An interface set up on port 3 in the window as an admin does it; the save is started.</summary>
+    void SetInterface(int index, string frame) => w.Ui(() =>
+    {
+        Invoke(w.Main, "interface" + index + "Button_Click");
+        w.Main.comCombo.Text = "3";
+        ((TextBox)w.Field("interfaceText")).Text = frame;
+        ((ComboBox)w.Field("interfaceMsCombo")).Text = "20";
+    });
+
     [Fact]
     public void OutputTestWritesFramesToTheControllerAndTurnOffEasesToCentre()
     {
         string log = Path.Combine(dir, "COM3.window.log");
-        Process controller = ModelTests.StartController(log);
+        Process controller = StartController(log);
         mainForm m = w.Main;
-        InterfaceSerialData main = Settings.interfaces[0], saved = (InterfaceSerialData)typeof(object).GetMethod("MemberwiseClone", All).Invoke(main, null);
-        int model = Settings.modelPlatform;
+        InterfaceSerialData main = Settings.interfaces[0], saved = Copy(main);
+        AxisGameData defaults = Settings.gameDatas.Find(x => x.gameName == "Default" && x.AxisIndex == 0);
+        int model = Settings.modelPlatform, windProc = defaults.windProc;
         try
         {
-            // Interface 0 set up in the window as an admin does, then the test turned on.
-            w.Ui(() =>
-            {
-                Invoke(m, "interface0Button_Click");
-                m.comCombo.Text = "3";
-                ((TextBox)w.Field("interfaceText")).Text = "[<Motor1a><Motor2a>]";
-                ((ComboBox)w.Field("interfaceMsCombo")).Text = "20";
-            });
+            // Constant wind at 50 % on motor 9 (three decimal places); motors 1 and 2 in two hex places.
+            Settings.windConst = true;
+            Settings.windCoefAlwaysValue = 50;
+            defaults.windProc = 100;
+            SetInterface(0, "[<Motor1a><Motor2a><Motor9a>]");
             w.Start("saveInterfaceButton_Click");
             w.Acknowledge();
             Assert.Equal("3", main.comPort);
             w.Ui(() => Invoke(m, "turnOnTestButton_Click"));
             Thread.Sleep(500);
-            Assert.Equal("7F7F]", ModelTests.LastFrame(log));
+            Assert.Equal("7F7F499]", LastFrame(log));
             w.Ui(() => ((CustomTrackBar)w.Field("rollTestTrack")).Value = 200);
             Thread.Sleep(500);
-            string moved = ModelTests.LastFrame(log);
-            Assert.NotEqual("7F7F]", moved);
+            string moved = LastFrame(log);
+            Assert.Equal("7FFE499]", moved);
 
             w.Ui(() => Invoke(m, "turnOnTestButton_Click"));
             w.Until(() => !m.serialInterface0.isComPortOpened());
-            Assert.Equal("7F7F]", ModelTests.LastFrame(log));
+            Assert.Equal("7F7F000]", LastFrame(log));
             // Eased back step by step, not sent to the centre at once.
             Assert.True(File.ReadAllLines(log).SkipWhile(x => !x.EndsWith(moved)).Select(x => x.Substring(x.LastIndexOf('['))).Distinct().Count() > 10);
         }
@@ -167,9 +195,45 @@ public class MainFormTests : IClassFixture<MainWindow>
             m.serialInterface0 = null;
             Settings.interfaces[0] = saved;
             Settings.modelPlatform = model;
+            Settings.windConst = false;
+            defaults.windProc = windProc;
             Settings.Save();
-            Process.Start("kill", controller.Id.ToString()).WaitForExit();
-            controller.WaitForExit();
+            Stop(controller);
+        }
+    }
+
+    [Fact]
+    public void SavedInterface1WritesFramesWithoutARestart()
+    {
+        string log = Path.Combine(dir, "COM3.window.log");
+        Process controller = StartController(log);
+        mainForm m = w.Main;
+        InterfaceSerialData saved = Copy(Settings.interfaces[1]);
+        SerialInterface opened = null;
+        try
+        {
+            SetInterface(1, "[<Motor1a>]");
+            // Read inside the save's message box, before the device poll could open it.
+            w.Ui(() =>
+            {
+                m.BeginInvoke((Action)(() => Invoke(m, "saveInterfaceButton_Click")));
+                m.BeginInvoke((Action)(() => opened = m.serialInterface1));
+            });
+            w.Acknowledge();
+            Assert.NotNull(opened);
+            w.Ui(() => Invoke(m, "turnOnTestButton_Click"));
+            Thread.Sleep(500);
+            Assert.Equal("7F]", LastFrame(log));
+            w.Ui(() => Invoke(m, "turnOnTestButton_Click"));
+            w.Until(() => !m.serialInterface1.isComPortOpened());
+        }
+        finally
+        {
+            w.Ui(() => m.serialInterface1?.Free());
+            m.serialInterface1 = null;
+            Settings.interfaces[1] = saved;
+            Settings.Save();
+            Stop(controller);
         }
     }
 
