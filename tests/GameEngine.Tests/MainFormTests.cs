@@ -26,8 +26,12 @@ public class MainFormTests : IClassFixture<MainWindow>
         this.w = w;
     }
 
-    /// <summary>The user picks a game in gameCombo (wind games carry a ✱).</summary>
-    void Choose(string game) => w.Ui(() => w.Main.gameCombo.SelectedIndex = w.Main.gameCombo.Items.Cast<object>().ToList().FindIndex(x => x.ToString().Replace("✱", "") == game));
+    /// <summary>The user opens the axis page (a game session leaves the tools page shown) and picks a game in gameCombo (wind games carry a ✱).</summary>
+    void Choose(string game) => w.Ui(() =>
+    {
+        Invoke(w.Main, "axisButton_Click");
+        w.Main.gameCombo.SelectedIndex = w.Main.gameCombo.Items.Cast<object>().ToList().FindIndex(x => x.ToString().Replace("✱", "") == game);
+    });
 
     static string Caption(string lang, string key) =>
         File.ReadAllLines(Path.Combine(dir, "SetUp", "Languages", lang + ".ini")).First(x => x.Contains(key)).Split('=')[1].Trim();
