@@ -18,8 +18,7 @@ namespace GameEngine
             if (!File.Exists(file))
                 return;
             readGameAxisFromModel(file);
-            // A user preset is no Min/Standard/Max preset: Save records none (axisMode -1), so
-            // the platform model's preset is not loaded over it at the next start.
+            // Unlit, Save records no model preset (axisMode -1) to load over this one at the next start.
             minPresetButton.SetActive(false);
             standartPresetButton.SetActive(false);
             maxPresetButton.SetActive(false);

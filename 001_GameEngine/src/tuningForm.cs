@@ -64,8 +64,7 @@ namespace GameEngine
         private void InitializeComponent()
         {
             label12 = new Label { Bounds = new Rectangle(10, 13, 120, 20) };
-            // Not a drop-down list: mainForm sets the running game's name (without ✱), which a list
-            // would refuse, and only then does every change of Text show its limits.
+            // Editable: mainForm sets the running game's name (without ✱), which a list refuses.
             gameCombo = new ComboBox { Bounds = new Rectangle(135, 10, 220, 21) };
             gameCombo.TextChanged += (s, e) => showLimits();
             Controls.AddRange(new Control[] { label12, gameCombo });

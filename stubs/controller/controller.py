@@ -40,8 +40,7 @@ while not (os.path.exists(port) and os.path.exists(device)):
 keep = os.open(port, os.O_RDWR | os.O_NOCTTY)
 fd = os.open(device, os.O_RDWR | os.O_NOCTTY)
 log = open(a.log or port + '.log', 'a', buffering=1)
-# Mono keeps HKLM as folders (names in lower case) with a values.xml each, under
-# MONO_REGISTRY_PATH or /etc/mono/registry/LocalMachine.
+# Mono keeps a key as a folder (lower case) with a values.xml.
 usb = os.path.join(os.environ.get('MONO_REGISTRY_PATH', '/etc/mono/registry'), 'LocalMachine', 'system', 'currentcontrolset', 'enum', 'usb',
                    ('vid_%s&pid_%s' % (a.vid, a.pid)).lower())
 params = os.path.join(usb, a.serial.lower(), 'device parameters')

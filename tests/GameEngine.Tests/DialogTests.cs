@@ -72,7 +72,7 @@ public sealed class MainWindow
     public void Start(string handler, object sender = null) =>
         Main.BeginInvoke((Action)(() => typeof(mainForm).GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(Main, new[] { sender, EventArgs.Empty })));
 
-    public void Until(Func<bool> done)
+    public static void Until(Func<bool> done)
     {
         for (int i = 0; i < 150 && !done(); i++)
             Thread.Sleep(100);
@@ -132,7 +132,7 @@ public class DialogTests : IClassFixture<MainWindow>
             form.button1.PerformClick();
         });
         // The handler writes the text once the modal loop has returned.
-        w.Until(() => w.Ui(() => flt.Text) == "✱  5 7 0 0 0 0 6000 0");
+        MainWindow.Until(() => w.Ui(() => flt.Text) == "✱  5 7 0 0 0 0 6000 0");
 
         w.Start("fltAxis1aDof1Button_Click", flt);
         form = w.Dialog<filterForm>();
@@ -229,7 +229,7 @@ public class DialogTests : IClassFixture<MainWindow>
                 ip.portBox.Text = port.ToString();
                 ip.button1.PerformClick();
             });
-            w.Until(() => w.Ui(() => redirect.listBox1.Items.Count) == 1);
+            MainWindow.Until(() => w.Ui(() => redirect.listBox1.Items.Count) == 1);
             w.Ui(() => redirect.button3.PerformClick());
 
             // The game runs (its plug-in, a process under its name) and sends to its UDP port.
@@ -242,7 +242,7 @@ public class DialogTests : IClassFixture<MainWindow>
             Process running = Process.Start(exe, "30");
             try
             {
-                w.Until(() => (bool)w.Field("gameRunning"));
+                MainWindow.Until(() => (bool)w.Field("gameRunning"));
                 int gamePort = Settings.gameDatas.Find(x => x.gameName == game && x.AxisIndex == 0).gamePort;
                 // The start is announced before the game's socket is bound: send until one arrives.
                 target.Client.ReceiveTimeout = 300;
@@ -267,7 +267,7 @@ public class DialogTests : IClassFixture<MainWindow>
                 // The session ends once the watcher has also zeroed the values.
                 running.Kill();
                 GameTelemetry telemetry = (GameTelemetry)w.Field("gameTelemetry");
-                w.Until(() => !(bool)typeof(GameTelemetry).GetField("isAnyGameRunning", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(telemetry));
+                MainWindow.Until(() => !(bool)typeof(GameTelemetry).GetField("isAnyGameRunning", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(telemetry));
                 plugin.processName = "";
                 Settings.userRedirectDatas.RemoveAll(x => x.gameName == game);
                 Settings.Save();
@@ -289,9 +289,9 @@ public class DialogTests : IClassFixture<MainWindow>
         telemetry.Heave = -0.25;
         w.Ui(() => tuning.CaptureButton.PerformClick());
         telemetry.Roll = 0.75;
-        w.Until(() => w.Ui(() => tuning.rollMaxText.Text) == 0.75.ToString());
+        MainWindow.Until(() => w.Ui(() => tuning.rollMaxText.Text) == 0.75.ToString());
         telemetry.Roll = -0.5;
-        w.Until(() => w.Ui(() => tuning.rollMinText.Text) == (-0.5).ToString());
+        MainWindow.Until(() => w.Ui(() => tuning.rollMinText.Text) == (-0.5).ToString());
         w.Main.BeginInvoke((Action)(() => tuning.SaveButton.PerformClick()));
         w.Acknowledge();
         Assert.Equal(new[] { 0.75, -0.5, -0.25, -0.25 }, new[] { saved.maxRoll, saved.minRoll, saved.maxHeave, saved.minHeave });

@@ -26,7 +26,7 @@ public class MainFormTests : IClassFixture<MainWindow>
         this.w = w;
     }
 
-    /// <summary>The user opens the axis page (a game session leaves the tools page shown) and picks a game in gameCombo (wind games carry a ✱).</summary>
+    /// <summary>The user picks a game on the axis page (a game session leaves the tools page shown); wind games carry a ✱.</summary>
     void Choose(string game) => w.Ui(() =>
     {
         Invoke(w.Main, "axisButton_Click");
@@ -59,7 +59,7 @@ public class MainFormTests : IClassFixture<MainWindow>
                 password.passwordText.Text = (string)w.Field("str");
                 password.button1.PerformClick();
             });
-            w.Until(() => (bool)w.Field("adminMode"));
+            MainWindow.Until(() => (bool)w.Field("adminMode"));
             Assert.True(w.Ui(() => m.contextMenu1.MenuItems[1].Visible && m.contextMenu1.MenuItems[3].Visible));
         }
         finally
@@ -188,7 +188,7 @@ public class MainFormTests : IClassFixture<MainWindow>
             Assert.Equal("7FFE499]", moved);
 
             w.Ui(() => Invoke(m, "turnOnTestButton_Click"));
-            w.Until(() => !m.serialInterface0.isComPortOpened());
+            MainWindow.Until(() => !m.serialInterface0.isComPortOpened());
             Assert.Equal("7F7F000]", LastFrame(log));
             // Eased back step by step, not sent to the centre at once.
             Assert.True(File.ReadAllLines(log).SkipWhile(x => !x.EndsWith(moved)).Select(x => x.Substring(x.LastIndexOf('['))).Distinct().Count() > 10);
@@ -229,7 +229,7 @@ public class MainFormTests : IClassFixture<MainWindow>
             Thread.Sleep(500);
             Assert.Equal("7F]", LastFrame(log));
             w.Ui(() => Invoke(m, "turnOnTestButton_Click"));
-            w.Until(() => !m.serialInterface1.isComPortOpened());
+            MainWindow.Until(() => !m.serialInterface1.isComPortOpened());
         }
         finally
         {
@@ -358,13 +358,6 @@ public class MainFormTests : IClassFixture<MainWindow>
 [Collection("GameEngine")]
 public class StartTests
 {
-    static void Until(Func<bool> done)
-    {
-        for (int i = 0; i < 150 && !done(); i++)
-            Thread.Sleep(100);
-        Assert.True(done());
-    }
-
     [Fact]
     public void ProgramOpensTheWindowRefusesASecondCopyAndExitsFromTheTray()
     {
@@ -385,13 +378,13 @@ public class StartTests
         first.Start();
         mainForm m = null;
         Func<Func<object>, object> ui = f => m.Invoke(f);
-        Until(() => (m = loadingForm.form?.mainForm) != null && m.IsHandleCreated && (bool)ui(() => typeof(mainForm).GetField("isLoaded", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(m)));
+        MainWindow.Until(() => (m = loadingForm.form?.mainForm) != null && m.IsHandleCreated && (bool)ui(() => typeof(mainForm).GetField("isLoaded", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(m)));
         Assert.True((bool)ui(() => m.Visible && !loadingForm.form.Visible));
         Assert.Equal(File.ReadAllLines(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "SetUp", "Languages", "English.ini")).First(x => x.Contains("$Tools")).Split('=')[1].Trim(), ui(() => m.toolsButton.Text));
 
         second.Start();
         Form box = null;
-        Until(() => (box = Application.OpenForms.Cast<Form>().FirstOrDefault(x => x.Text == "2DOF Center")) != null);
+        MainWindow.Until(() => (box = Application.OpenForms.Cast<Form>().FirstOrDefault(x => x.Text == "2DOF Center")) != null);
         Assert.Contains("already", (string)box.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(box));
         box.Invoke((Action)box.Close);
         Assert.True(second.Join(5000));
