@@ -84,14 +84,16 @@ namespace GameEngine
             }
         }
         /// <summary>
-        /// Unlike the writes, there is no IsOpen check. On a closed port the exception is logged
-        /// and the buffer keeps its old contents.
+        /// Unlike the writes, there is no IsOpen check. Reads until the buffer is full, as the data
+        /// may arrive in pieces. On a closed port or a timeout the exception is logged and the rest
+        /// of the buffer keeps its old contents.
         /// </summary>
         public void Read(byte[] bytes)
         {
             try
             {
-                sp.Read(bytes, 0, bytes.Length);
+                for (int n = 0; n < bytes.Length; )
+                    n += sp.Read(bytes, n, bytes.Length - n);
             }
             catch (Exception e)
             {

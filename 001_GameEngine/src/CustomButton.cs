@@ -132,7 +132,8 @@ namespace GameEngine
                     }
                 }
 
-                e.Graphics.FillPath(new SolidBrush(back), gp);
+                using (Brush brush = new SolidBrush(back))
+                    e.Graphics.FillPath(brush, gp);
             }
 
             // Reset on each paint. Without an image, imageLocation stays (0,0), so the auto-placed
@@ -177,7 +178,8 @@ namespace GameEngine
             {
                 using (GraphicsPath gp = RoundedRect(r, Radius))
                 {
-                    e.Graphics.DrawPath(new Pen(Color.FromArgb(66, 73, 97)), gp);
+                    using (Pen pen = new Pen(Color.FromArgb(66, 73, 97)))
+                        e.Graphics.DrawPath(pen, gp);
                 }
             }
 
@@ -187,25 +189,28 @@ namespace GameEngine
                 Rectangle fon = new Rectangle(fonLocation.X, fonLocation.Y, fonSize.Width, fonSize.Height);
                 using (GraphicsPath fon_gp = RoundedRect(fon, 4))
                 {
-                    e.Graphics.FillPath(new SolidBrush(active ? fonActiveColor : fonColor), fon_gp);
+                    using (Brush brush = new SolidBrush(active ? fonActiveColor : fonColor))
+                        e.Graphics.FillPath(brush, fon_gp);
                 }
             }
 
             //draw round fon under image
             if (fonCircle)
             {
-                e.Graphics.FillEllipse(new SolidBrush(active ? fonActiveColor : fonColor), fonLocation.X, fonLocation.Y, fonSize.Width, fonSize.Height);
+                using (Brush brush = new SolidBrush(active ? fonActiveColor : fonColor))
+                    e.Graphics.FillEllipse(brush, fonLocation.X, fonLocation.Y, fonSize.Width, fonSize.Height);
             }
 
-            //draw image
-            if (butImage != null && butActiveImage!=null)
+            //draw image; without an active image the normal one is drawn in both states
+            if (butImage != null)
             {
                 Rectangle imageRect = new Rectangle(imageLocation.X, imageLocation.Y, imageSize.Width, imageSize.Height);
-                e.Graphics.DrawImage((active ? butActiveImage : butImage), imageRect);
+                e.Graphics.DrawImage((active && butActiveImage != null ? butActiveImage : butImage), imageRect);
             }
 
             //draw text
-            e.Graphics.DrawString(Text, Font, new SolidBrush(ForeColor), textLocation);
+            using (Brush brush = new SolidBrush(ForeColor))
+                e.Graphics.DrawString(Text, Font, brush, textLocation);
 
             // Runs after the custom drawing, so Paint event handlers draw over it.
             base.OnPaint(e); //Call the OnPaint method of the base class. 

@@ -56,7 +56,8 @@ namespace GameEngine
 
             using (GraphicsPath path = RoundedRect(r, 3))
             {
-                e.Graphics.FillPath(new SolidBrush(Color.FromArgb(238, 242, 243)), path);
+                using (Brush brush = new SolidBrush(Color.FromArgb(238, 242, 243)))
+                    e.Graphics.FillPath(brush, path);
             }
 
             if (Checked)
@@ -68,7 +69,8 @@ namespace GameEngine
 
                 using (GraphicsPath path = RoundedRect(r2, 3))
                 {
-                    e.Graphics.FillPath(new SolidBrush(Color.FromArgb(0, 123, 248)), path);
+                    using (Brush brush = new SolidBrush(Color.FromArgb(0, 123, 248)))
+                        e.Graphics.FillPath(brush, path);
                 }
             }
         }

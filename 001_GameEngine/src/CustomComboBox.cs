@@ -87,16 +87,18 @@ namespace GameEngine
             if (e.Bounds.Y == 3)// это костыль
                 return;
 
-            StringFormat sf = new StringFormat();
+            using StringFormat sf = new StringFormat();
             sf.LineAlignment = StringAlignment.Center;
             sf.Alignment = _textAlign;
 
-            Brush brush = new SolidBrush(ForeColor);
+            using Brush foreBrush = new SolidBrush(ForeColor);
+            Brush brush = foreBrush;
 
             if ((e.State & DrawItemState.Selected) == DrawItemState.Selected)
             {
                 brush = SystemBrushes.HighlightText;
-                e.Graphics.FillRectangle(new SolidBrush(Color.FromArgb(0, 123, 248)), e.Bounds);
+                using (Brush selected = new SolidBrush(Color.FromArgb(0, 123, 248)))
+                    e.Graphics.FillRectangle(selected, e.Bounds);
             }
             else
                 e.Graphics.FillRectangle(Brushes.White, e.Bounds);
@@ -157,11 +159,12 @@ namespace GameEngine
 
             using (GraphicsPath path = RoundedRect(r, radius))
             {
-                e.Graphics.FillPath(new SolidBrush(Color.White), path);
+                using (Brush brush = new SolidBrush(Color.White))
+                    e.Graphics.FillPath(brush, path);
             }
 
 
-            Brush textBrush = new SolidBrush(ForeColor);
+            using Brush textBrush = new SolidBrush(ForeColor);
 
             // The height of one letter centres the text vertically, so the position does not
             // depend on the selected text.

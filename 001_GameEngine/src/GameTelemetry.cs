@@ -111,8 +111,8 @@ namespace GameEngine
         }
 
         /// <summary>
-        /// Builds one UDP socket per redirect entry (expert and user) for this game. IPAddress.Parse
-        /// throws on a malformed Ip, which would stop the data thread before it starts receiving.
+        /// Builds one UDP socket per redirect entry (expert and user) for this game. An entry whose
+        /// Ip or Port is malformed is left out, so the session and the other targets go on.
         /// </summary>
         void InitRedirectSocket(string gameName)
         {
@@ -123,9 +123,11 @@ namespace GameEngine
 
             foreach (RedirectData rData in redirectDatas)
             {
+                IPAddress sendTo_address;
+                if (!IPAddress.TryParse(rData.Ip, out sendTo_address) || rData.Port < IPEndPoint.MinPort || rData.Port > IPEndPoint.MaxPort)
+                    continue;
                 //Create socket        
                 Socket sockR = new Socket(AddressFamily.InterNetwork, SocketType.Dgram, ProtocolType.Udp);
-                IPAddress sendTo_address = IPAddress.Parse(rData.Ip);
                 IPEndPoint ep = new IPEndPoint(sendTo_address, rData.Port);
 
                 sockRedirects.Add(sockR);
@@ -470,9 +472,9 @@ namespace GameEngine
                             MLog.Log("OnStopGame " + rp.gameName, MLog.LogType.INFO);
                             OnStartGame(rp.gameName, false);
 
-                            // This stops the running reader. Closing the socket makes a pending
-                            // ReceiveFrom return at once instead of waiting for its 3 s timeout.
-                            terminated = true;
+                            // This stops the running reader, if one started. Closing the socket makes a
+                            // pending ReceiveFrom return at once instead of waiting for its 3 s timeout.
+                            terminated = thData != null && thData.IsAlive;
                             try
                             {
                                 if (SrvSock != null)
@@ -488,7 +490,7 @@ namespace GameEngine
                             runningGames.Remove(rp);
                             // Gives the data thread time to leave its loop and set terminated back
                             // to false, because this watcher loop also stops while terminated is
-                            // true.
+                            // true. Without a data thread it stays false.
                             Thread.Sleep(500);
                             sRawData = "";
                             Pitch = 0;
@@ -509,6 +511,7 @@ namespace GameEngine
                     Thread.Sleep(1000);
                 }
             }));
+            th.IsBackground = true;
             th.Start();
         }
 
@@ -552,12 +555,21 @@ namespace GameEngine
             string cname;
 
             // Plugins are found by convention: SetUp\Plugins\<game>_GamePlugin.dll holding the
-            // type <game>_GamePlugin.GamePlugin. A missing file or type throws here, on the
-            // watcher thread.
-            a = Assembly.LoadFrom(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "SetUp", "Plugins", gameName + "_GamePlugin.dll"));
-            cname = gameName + "_GamePlugin.GamePlugin";
-            t = a.GetType(cname);
-            IPlugin_Game gamePlugin = (IPlugin_Game)Activator.CreateInstance(t);
+            // type <game>_GamePlugin.GamePlugin. A missing file or type is logged and no reader
+            // starts.
+            IPlugin_Game gamePlugin;
+            try
+            {
+                a = Assembly.LoadFrom(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "SetUp", "Plugins", gameName + "_GamePlugin.dll"));
+                cname = gameName + "_GamePlugin.GamePlugin";
+                t = a.GetType(cname);
+                gamePlugin = (IPlugin_Game)Activator.CreateInstance(t);
+            }
+            catch (Exception e)
+            {
+                MLog.Log("MemoryHook_Error: " + e.Message, MLog.LogType.ERROR);
+                return;
+            }
 
             thData = new Thread(new ThreadStart(delegate ()
             {
@@ -640,10 +652,19 @@ namespace GameEngine
             Type t;
             string cname;
 
-            a = Assembly.LoadFrom(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "SetUp", "Plugins", gameName + "_GamePlugin.dll"));
-            cname = gameName + "_GamePlugin.GamePlugin";
-            t = a.GetType(cname);
-            IPlugin_Game gamePlugin = (IPlugin_Game)Activator.CreateInstance(t);
+            IPlugin_Game gamePlugin;
+            try
+            {
+                a = Assembly.LoadFrom(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "SetUp", "Plugins", gameName + "_GamePlugin.dll"));
+                cname = gameName + "_GamePlugin.GamePlugin";
+                t = a.GetType(cname);
+                gamePlugin = (IPlugin_Game)Activator.CreateInstance(t);
+            }
+            catch (Exception e)
+            {
+                MLog.Log("MemoryReader_Error: " + e.Message, MLog.LogType.ERROR);
+                return;
+            }
             
             thData = new Thread(new ThreadStart(delegate ()
                 {
@@ -789,22 +810,22 @@ namespace GameEngine
                         // leave the previous values in place.
                         if (recv >= 6)
                         {
-                            try
+                            // Raw bytes are forwarded before parsing. A plugin error therefore
+                            // never blocks forwarding, and a send error is ignored so the other
+                            // targets and parsing still run.
+                            if (sockRedirects.Count > 0)
                             {
-                                // Raw bytes are forwarded before parsing. A plugin error therefore
-                                // never blocks forwarding, and a send error is ignored so parsing
-                                // still runs.
-                                if (sockRedirects.Count > 0)
+                                for (int i = 0; i < sockRedirects.Count; i++)
                                 {
-                                    for (int i = 0; i < sockRedirects.Count; i++)
+                                    try
                                     {
                                         sockRedirects[i].SendTo(data, recv, SocketFlags.None, endPointRedirects[i]);
                                     }
-                                }
-                            }
-                            catch
-                            {
+                                    catch
+                                    {
 
+                                    }
+                                }
                             }
 
                             MLog.Log("GameData_Plugin Processing...", MLog.LogType.INFO);
@@ -814,30 +835,39 @@ namespace GameEngine
 
                             sRawData = sData;
 
-                            gamePlugin.Process_PacketRecieved(sData);
-
-                            if (!disabled)
+                            // As in the memory readers, an error in one packet is logged and the
+                            // loop goes on.
+                            try
                             {
-                                Pitch = gamePlugin.Get_PitchOutput();
-                                Roll = gamePlugin.Get_RollOutput();
-                                Yaw = gamePlugin.Get_YawOutput();
-                                Surge = gamePlugin.Get_SurgeOutput();
-                                Sway = gamePlugin.Get_SwayOutput();
-                                Heave = gamePlugin.Get_HeaveOutput();
-                                Extra1 = gamePlugin.Get_Extra1Output();
-                                Extra2 = gamePlugin.Get_Extra2Output();
-                                Extra3 = gamePlugin.Get_Extra3Output();
-                                string strWind = gamePlugin.Get_Dash1_Output();
-                                Wind = GetValueFromSpeedString(strWind);
+                                gamePlugin.Process_PacketRecieved(sData);
 
-                                MLog.Log("GameData_Plugin: " + 
-                                    "Pitch: " + Pitch.ToString() +
-                                    " Roll: " + Roll.ToString() +
-                                    " Yaw: " + Yaw.ToString() +
-                                    " Surge: " + Surge.ToString() +
-                                    " Sway: " + Sway.ToString() +
-                                    " Heave: " + Heave.ToString() +
-                                    " Speed: " + Wind.ToString(), MLog.LogType.INFO);
+                                if (!disabled)
+                                {
+                                    Pitch = gamePlugin.Get_PitchOutput();
+                                    Roll = gamePlugin.Get_RollOutput();
+                                    Yaw = gamePlugin.Get_YawOutput();
+                                    Surge = gamePlugin.Get_SurgeOutput();
+                                    Sway = gamePlugin.Get_SwayOutput();
+                                    Heave = gamePlugin.Get_HeaveOutput();
+                                    Extra1 = gamePlugin.Get_Extra1Output();
+                                    Extra2 = gamePlugin.Get_Extra2Output();
+                                    Extra3 = gamePlugin.Get_Extra3Output();
+                                    string strWind = gamePlugin.Get_Dash1_Output();
+                                    Wind = GetValueFromSpeedString(strWind);
+
+                                    MLog.Log("GameData_Plugin: " + 
+                                        "Pitch: " + Pitch.ToString() +
+                                        " Roll: " + Roll.ToString() +
+                                        " Yaw: " + Yaw.ToString() +
+                                        " Surge: " + Surge.ToString() +
+                                        " Sway: " + Sway.ToString() +
+                                        " Heave: " + Heave.ToString() +
+                                        " Speed: " + Wind.ToString(), MLog.LogType.INFO);
+                                }
+                            }
+                            catch (Exception e)
+                            {
+                                MLog.Log("GameEngineServer_Error: " + e.Message, MLog.LogType.ERROR);
                             }
 
 

@@ -1,5 +1,6 @@
 using System;
 using System.IO.Compression;
+using System.Runtime.Serialization;
 using System.Windows.Forms;
 
 namespace GameEngine
@@ -17,6 +18,9 @@ namespace GameEngine
         public string stopBits {get;set;}
         public string dataBits {get;set;}
         public string startUp {get;set;}
+        // Optional, so settings saved before it was kept still read back (as 0).
+        [field: OptionalField]
+        public int startUp_msec {get;set;}
         public string interfaceData {get;set;}
         public string shutDown { get; set; }
         public int interfaceData_msec {get;set;}
@@ -39,6 +43,7 @@ namespace GameEngine
             this.stopBits = stopBits;
             this.dataBits = dataBits;
             this.startUp = startUp;
+            this.startUp_msec = startUp_msec;
             this.interfaceData = interfaceData;
             this.shutDown = shutDown;          
             this.interfaceData_msec = interfaceData_msec;

@@ -256,8 +256,7 @@ namespace GameEngine
             mainForm.toolTips[14].SetToolTip(mainForm.windCoefAlwaysTrack, str.First(x => x.Contains("$WindCoef_Always_ToolTip")).Split('=')[1].Trim());
             mainForm.groupBox12Lab.Text = str.First(x => x.Contains("$Instruction")).Split('=')[1].Trim();
             mainForm.toolTips[15].SetToolTip(mainForm.instructionButton, str.First(x => x.Contains("$Instruction_ToolTip")).Split('=')[1].Trim());
-            // This caption is a fixed literal and does not come from the language file.
-            mainForm.instructionButton.Text = "Открыть инструкцию";
+            mainForm.instructionButton.Text = str.First(x => x.Contains("$Open_Manual")).Split('=')[1].Trim();
             okText = str.First(x => x.Contains("$OK")).Split('=')[1].Trim();
             cancelText = str.First(x => x.Contains("$Cancel")).Split('=')[1].Trim();
             gamePort_ToolTip = str.First(x => x.Contains("$GamePort_ToolTip")).Split('=')[1].Trim();

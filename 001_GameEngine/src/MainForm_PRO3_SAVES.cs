@@ -278,9 +278,9 @@ namespace GameEngine {
                 // therefore produces an empty word, which moves every later field one place and
                 // makes Convert.ToInt32 throw on the empty word.
                 var split = fltAxis1aDof1Button.Text.Split(' ');
-                // Captions of one or two words leave all eight values at zero. Words 0 and 1 are
-                // never read as numbers.
-                if (split.Length >= 3) {
+                // Captions of fewer than ten words leave all eight values at zero. Words 0 and 1
+                // are never read as numbers.
+                if (split.Length >= 10) {
                     // Fields are read by position, from words 2 to 9. SmoothingSim is word 7,
                     // after DeathToZero, even though it is declared first above. For example, "x y
                     // 5 0 3 0 1 2 100 50" gives Smoothing 5, Nonlinear 0, Deathzone 3, Antiroll 0,
@@ -320,7 +320,7 @@ namespace GameEngine {
             {
                 // Same caption layout as above. Words 2 to 9 go to index 1.
                 var split = fltAxis1aDof2Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -353,7 +353,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis1aDof3Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -386,7 +386,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis1aDof4Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -419,7 +419,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis1aDof5Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -452,7 +452,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis1aDof6Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -485,7 +485,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis2aDof1Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -518,7 +518,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis2aDof2Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -551,7 +551,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis2aDof3Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -584,7 +584,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis2aDof4Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -617,7 +617,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis2aDof5Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -650,7 +650,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis2aDof6Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -683,7 +683,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis3aDof1Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -716,7 +716,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis3aDof2Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -749,7 +749,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis3aDof3Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -782,7 +782,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis3aDof4Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -815,7 +815,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis3aDof5Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -848,7 +848,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis3aDof6Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -881,7 +881,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis4aDof1Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -914,7 +914,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis4aDof2Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -947,7 +947,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis4aDof3Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -980,7 +980,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis4aDof4Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -1013,7 +1013,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis4aDof5Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -1046,7 +1046,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis4aDof6Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -1079,7 +1079,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis5aDof1Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -1112,7 +1112,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis5aDof2Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -1145,7 +1145,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis5aDof3Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -1178,7 +1178,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis5aDof4Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -1211,7 +1211,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis5aDof5Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -1244,7 +1244,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis5aDof6Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -1277,7 +1277,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis6aDof1Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -1310,7 +1310,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis6aDof2Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -1343,7 +1343,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis6aDof3Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -1376,7 +1376,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis6aDof4Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -1409,7 +1409,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis6aDof5Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -1442,7 +1442,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis6aDof6Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -1475,7 +1475,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis7aDof1Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -1508,7 +1508,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis7aDof2Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -1541,7 +1541,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis7aDof3Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -1574,7 +1574,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis7aDof4Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -1607,7 +1607,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis7aDof5Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -1640,7 +1640,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis7aDof6Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -1673,7 +1673,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis8aDof1Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -1706,7 +1706,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis8aDof2Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -1739,7 +1739,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis8aDof3Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -1772,7 +1772,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis8aDof4Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -1805,7 +1805,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis8aDof5Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];
@@ -1838,7 +1838,7 @@ namespace GameEngine {
 
             {
                 var split = fltAxis8aDof6Button.Text.Split(' ');
-                if (split.Length >= 3) {
+                if (split.Length >= 10) {
                     smoothing = split[2];
                     nonlinear = split[3];
                     deathzone = split[4];

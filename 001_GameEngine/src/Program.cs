@@ -33,8 +33,8 @@ namespace GameEngine
                 string whatlangSetUp = "Русский";
                 if (File.Exists(path))
                 {
-                    BinaryReader br = new BinaryReader(new FileStream(path, FileMode.Open));
-                    whatlangSetUp = br.ReadString();
+                    using (BinaryReader br = new BinaryReader(new FileStream(path, FileMode.Open)))
+                        whatlangSetUp = br.ReadString();
                 }
                 string pathsLang = Path.GetDirectoryName(Application.ExecutablePath) + @"\SetUp\Languages";
                 string[] data = File.ReadAllLines(pathsLang + @"\" + whatlangSetUp + @".ini");

@@ -791,10 +791,10 @@ namespace GameEngine
             var pattern = String.Format("^VID_{0}.PID_{1}", VID, PID);
             var _rx = new System.Text.RegularExpressions.Regex(pattern, System.Text.RegularExpressions.RegexOptions.IgnoreCase);
             Microsoft.Win32.RegistryKey rk1 = Microsoft.Win32.Registry.LocalMachine;
-            Microsoft.Win32.RegistryKey rk2 = rk1.OpenSubKey("SYSTEM\\CurrentControlSet\\Enum");
+            using Microsoft.Win32.RegistryKey rk2 = rk1.OpenSubKey("SYSTEM\\CurrentControlSet\\Enum");
             foreach (String s3 in rk2.GetSubKeyNames())
             {
-                Microsoft.Win32.RegistryKey rk3 = rk2.OpenSubKey(s3);
+                using Microsoft.Win32.RegistryKey rk3 = rk2.OpenSubKey(s3);
                 // A key that cannot be read is skipped, so the scan still returns the ports it did
                 // find.
                 try
@@ -805,14 +805,14 @@ namespace GameEngine
                         {
                             if (_rx.Match(s).Success)
                             {
-                                Microsoft.Win32.RegistryKey rk4 = rk3.OpenSubKey(s);
+                                using Microsoft.Win32.RegistryKey rk4 = rk3.OpenSubKey(s);
                                 foreach (String s2 in rk4.GetSubKeyNames())
                                 {
                                     try
                                     {
-                                        Microsoft.Win32.RegistryKey rk5 = rk4.OpenSubKey(s2);
+                                        using Microsoft.Win32.RegistryKey rk5 = rk4.OpenSubKey(s2);
                                         string location = (string)rk5.GetValue("LocationInformation");
-                                        Microsoft.Win32.RegistryKey rk6 = rk5.OpenSubKey("Device Parameters");
+                                        using Microsoft.Win32.RegistryKey rk6 = rk5.OpenSubKey("Device Parameters");
                                         string portName = (string)rk6.GetValue("PortName");
                                         if (!string.IsNullOrEmpty(portName) && System.IO.Ports.SerialPort.GetPortNames().Contains(portName) && !listPorts.Contains(portName))
                                             listPorts.Add(portName);

@@ -218,7 +218,7 @@ namespace GameEngine
                 if (!File.Exists(file)) continue;
                 using (Stream s = File.Open(file, FileMode.Open))
                 {
-                    BinaryFormatter formatter = new BinaryFormatter();
+                    BinaryFormatter formatter = new BinaryFormatter() { Binder = new PresetBinder() };
                     List<AxisDofData> cells = (List<AxisDofData>)formatter.Deserialize(s);
                     d.windProc = ((AxisGameData)formatter.Deserialize(s)).windProc;
                     cells.ForEach(x => { x.gameName = d.gameName; x.AxisIndex = d.AxisIndex; });

@@ -113,7 +113,8 @@ namespace GameEngine
             bool pointSeparator = false;
             try
             {
-                Convert.ToDouble("1.1234");
+                // Float allows no group separator, so a culture that groups with a point throws too.
+                double.Parse("1.1234", System.Globalization.NumberStyles.Float);
                 MLog.Log("Decimal_separator - point", MLog.LogType.INFO);
                 pointSeparator = true;
             }
@@ -159,12 +160,14 @@ namespace GameEngine
         {
             try
             {
-                HttpClient httpClient = new HttpClient();
+                using HttpClient httpClient = new HttpClient();
                 httpClient.Timeout = TimeSpan.FromSeconds(5000);
                 httpClient.BaseAddress = new Uri(versionInfoForm.updateServer);
 
                 HttpRequestMessage headRequest = new HttpRequestMessage(HttpMethod.Get, "version.ini");
                 var response = await httpClient.SendAsync(headRequest);
+                // An error page is no version: it throws and is logged below.
+                response.EnsureSuccessStatusCode();
                 string str = await response.Content.ReadAsStringAsync();
                 MLog.Log("Ver: " + str, MLog.LogType.INFO);
 
@@ -184,12 +187,13 @@ namespace GameEngine
             try
             {
                 versionInfo = "";
-                HttpClient httpClient = new HttpClient();
+                using HttpClient httpClient = new HttpClient();
                 httpClient.Timeout = TimeSpan.FromSeconds(5000);
                 httpClient.BaseAddress = new Uri(versionInfoForm.updateServer);
 
                 HttpRequestMessage headRequest = new HttpRequestMessage(HttpMethod.Get, "version_info.txt");
                 var response = await httpClient.SendAsync(headRequest);
+                response.EnsureSuccessStatusCode();
                 byte[] res = await response.Content.ReadAsByteArrayAsync();
                 versionInfo = Encoding.UTF8.GetString(res);
                 MLog.Log("Ver_info: " + versionInfo, MLog.LogType.INFO);
@@ -212,11 +216,11 @@ namespace GameEngine
                         httpClient.BaseAddress = new Uri(versionInfoForm.updateServer);
 
                         var task = httpClient.GetStreamAsync("install_ELVODEX_Center.exe");
-                        using (var response = task)
+                        using (var response = task.Result)
                         {
                             using (var fs = new FileStream(Path.GetDirectoryName(Application.ExecutablePath) + "\\SetUp\\install_ELVODEX_Center.exe", FileMode.Create))
                             {
-                                response.Result.CopyTo(fs);
+                                response.CopyTo(fs);
                             }
                         }
                         try

@@ -494,9 +494,9 @@ namespace GameEngine {
                         // The port is given a 50 ms pause after closing before it is reopened with
                         // the new parameters. This blocks the UI thread for that time.
                         Thread.Sleep(50);
-                        // If any serial field is "-", the main interface is freed and set to null
-                        // so that checkDevices can rebuild it later. Otherwise it restarts with
-                        // the new values.
+                        // If any serial field is "-", the interface is freed and set to null so
+                        // that checkDevices or the next save can rebuild it. Otherwise it restarts
+                        // with the new values. Interfaces 1-8 below do the same.
                         if (comCombo.Text == "-" || bitsCombo.Text == "-" || dataCombo.Text == "-" || stopCombo.Text == "-") {
                             serialInterface0.Free(); serialInterface0 = null;
                         } else serialInterface0.startComPort(true, true);
@@ -522,7 +522,7 @@ namespace GameEngine {
                         serialInterface1.stopComPort();
                         Thread.Sleep(50);
                         if (comCombo.Text == "-" || bitsCombo.Text == "-" || dataCombo.Text == "-" || stopCombo.Text == "-")
-                            serialInterface1.Free();
+                        { serialInterface1.Free(); serialInterface1 = null; }
                         else serialInterface1.startComPort(true, true);
                     } else if (comCombo.Text != "-" && bitsCombo.Text != "-" && dataCombo.Text != "-" && stopCombo.Text != "-")
                         serialInterface1 = new SerialInterface(Settings.interfaces[(int)Inters.second], gameTelemetry, (int)Inters.second);
@@ -532,7 +532,7 @@ namespace GameEngine {
                         serialInterface2.stopComPort();
                         Thread.Sleep(50);
                         if (comCombo.Text == "-" || bitsCombo.Text == "-" || dataCombo.Text == "-" || stopCombo.Text == "-")
-                            serialInterface2.Free();
+                        { serialInterface2.Free(); serialInterface2 = null; }
                         else serialInterface2.startComPort(true, true);
                     } else if (comCombo.Text != "-" && bitsCombo.Text != "-" && dataCombo.Text != "-" && stopCombo.Text != "-")
                         serialInterface2 = new SerialInterface(Settings.interfaces[(int)Inters.third], gameTelemetry, (int)Inters.third);
@@ -542,7 +542,7 @@ namespace GameEngine {
                         serialInterface3.stopComPort();
                         Thread.Sleep(50);
                         if (comCombo.Text == "-" || bitsCombo.Text == "-" || dataCombo.Text == "-" || stopCombo.Text == "-")
-                            serialInterface3.Free();
+                        { serialInterface3.Free(); serialInterface3 = null; }
                         else serialInterface3.startComPort(true, true);
                     } else if (comCombo.Text != "-" && bitsCombo.Text != "-" && dataCombo.Text != "-" && stopCombo.Text != "-")
                         serialInterface3 = new SerialInterface(Settings.interfaces[(int)Inters.fourth], gameTelemetry, (int)Inters.fourth);
@@ -552,7 +552,7 @@ namespace GameEngine {
                         serialInterface4.stopComPort();
                         Thread.Sleep(50);
                         if (comCombo.Text == "-" || bitsCombo.Text == "-" || dataCombo.Text == "-" || stopCombo.Text == "-")
-                            serialInterface4.Free();
+                        { serialInterface4.Free(); serialInterface4 = null; }
                         else serialInterface4.startComPort(true, true);
                     } else if (comCombo.Text != "-" && bitsCombo.Text != "-" && dataCombo.Text != "-" && stopCombo.Text != "-")
                         serialInterface4 = new SerialInterface(Settings.interfaces[(int)Inters.fifth], gameTelemetry, (int)Inters.fifth);
@@ -562,7 +562,7 @@ namespace GameEngine {
                         serialInterface5.stopComPort();
                         Thread.Sleep(50);
                         if (comCombo.Text == "-" || bitsCombo.Text == "-" || dataCombo.Text == "-" || stopCombo.Text == "-")
-                            serialInterface5.Free();
+                        { serialInterface5.Free(); serialInterface5 = null; }
                         else serialInterface5.startComPort(true, true);
                     } else if (comCombo.Text != "-" && bitsCombo.Text != "-" && dataCombo.Text != "-" && stopCombo.Text != "-")
                         serialInterface5 = new SerialInterface(Settings.interfaces[(int)Inters.sixth], gameTelemetry, (int)Inters.sixth);
@@ -572,7 +572,7 @@ namespace GameEngine {
                         serialInterface6.stopComPort();
                         Thread.Sleep(50);
                         if (comCombo.Text == "-" || bitsCombo.Text == "-" || dataCombo.Text == "-" || stopCombo.Text == "-")
-                            serialInterface6.Free();
+                        { serialInterface6.Free(); serialInterface6 = null; }
                         else serialInterface6.startComPort(true, true);
                     } else if (comCombo.Text != "-" && bitsCombo.Text != "-" && dataCombo.Text != "-" && stopCombo.Text != "-")
                         serialInterface6 = new SerialInterface(Settings.interfaces[(int)Inters.seventh], gameTelemetry, (int)Inters.seventh);
@@ -582,7 +582,7 @@ namespace GameEngine {
                         serialInterface7.stopComPort();
                         Thread.Sleep(50);
                         if (comCombo.Text == "-" || bitsCombo.Text == "-" || dataCombo.Text == "-" || stopCombo.Text == "-")
-                            serialInterface7.Free();
+                        { serialInterface7.Free(); serialInterface7 = null; }
                         else serialInterface7.startComPort(true, true);
                     } else if (comCombo.Text != "-" && bitsCombo.Text != "-" && dataCombo.Text != "-" && stopCombo.Text != "-")
                         serialInterface7 = new SerialInterface(Settings.interfaces[(int)Inters.eighth], gameTelemetry, (int)Inters.eighth);
@@ -592,7 +592,7 @@ namespace GameEngine {
                         serialInterface8.stopComPort();
                         Thread.Sleep(50);
                         if (comCombo.Text == "-" || bitsCombo.Text == "-" || dataCombo.Text == "-" || stopCombo.Text == "-")
-                            serialInterface8.Free();
+                        { serialInterface8.Free(); serialInterface8 = null; }
                         else serialInterface8.startComPort(true, true);
                     } else if (comCombo.Text != "-" && bitsCombo.Text != "-" && dataCombo.Text != "-" && stopCombo.Text != "-")
                         serialInterface8 = new SerialInterface(Settings.interfaces[(int)Inters.ninth], gameTelemetry, (int)Inters.ninth);

@@ -55,7 +55,8 @@ namespace GameEngine
         private void LoadHelpImages(string game)
         {
             // Cleared first so that pictures of the previous game never remain when the new game
-            // has none.
+            // has none; they are disposed once the new picture is shown.
+            Image[] oldImages = helpGameImages.ToArray();
             helpGameImages.Clear();
             string path;
             string[] files;
@@ -63,7 +64,6 @@ namespace GameEngine
             {
                 path = Path.GetDirectoryName(Application.ExecutablePath) + "\\SetUp\\Helps\\Images\\" + game;
                 files = Directory.GetFiles(path);
-                if (files.Length == 0) return;
 
                 Array.Sort(files);
                 foreach (var file in files)
@@ -116,6 +116,7 @@ namespace GameEngine
 
             // Always shows the first picture, or the empty state, after a reload.
             descGameButton1_Click(null, null);
+            Array.ForEach(oldImages, x => x.Dispose());
         }
         private void gameCombo_SelectedValueChanged(object sender, EventArgs e)
         {
@@ -184,6 +185,7 @@ namespace GameEngine
                 // Both images are cleared first so a game without a banner file shows nothing
                 // rather than the previous banner.
                 gamePicture.Image = null;
+                gamePicture.BackgroundImage?.Dispose();
                 gamePicture.BackgroundImage = null;
 
                 if (gameCombo.Text == "-") path = Path.GetDirectoryName(Application.ExecutablePath) + "\\SetUp\\Images\\main.jpg";

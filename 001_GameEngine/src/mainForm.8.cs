@@ -19,7 +19,6 @@ namespace GameEngine
 		{
 			if (modeCombo.SelectedIndex == 1)
 			{
-				enExpertMode = true;
 				if (!enExpertMode)
 				{
 					do
@@ -401,7 +400,9 @@ namespace GameEngine
 				}
 				else
 				{
-					plugin_game.PatchGame("", "");
+					// As with a folder, a false result aborts and no settings are changed.
+					if (!plugin_game.PatchGame("", ""))
+						return;
 					Plugin plugin2 = Settings.plugins.Find((Plugin x) => x.gameName == game);
 					// A single space marks a game as patched when the plugin needs no folder. It
 					// is not "", so the game counts as patched, and the Trim check in the tooltip

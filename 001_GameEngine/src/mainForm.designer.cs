@@ -52,7 +52,7 @@ namespace GameEngine
             {
                 using (System.IO.Stream mem = System.IO.File.Open(filename, System.IO.FileMode.Open))
                 {
-                    System.Runtime.Serialization.Formatters.Binary.BinaryFormatter formatter = new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter();
+                    System.Runtime.Serialization.Formatters.Binary.BinaryFormatter formatter = new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter() { Binder = new PresetBinder() };
                     InterfaceSerialData data = (InterfaceSerialData)formatter.Deserialize(mem);
                     selectInterface(-1, data);
                     MessageBoxShow(presetsCombo.Text + " " + Settings.language.interfacePresetLoaded);
@@ -498,7 +498,7 @@ namespace GameEngine
                 using (System.IO.Stream mem = System.IO.File.Open(filename, System.IO.FileMode.Open))
                 {
                     List<AxisDofData> axisDofList = new List<AxisDofData>();
-                    System.Runtime.Serialization.Formatters.Binary.BinaryFormatter formatter = new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter();
+                    System.Runtime.Serialization.Formatters.Binary.BinaryFormatter formatter = new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter() { Binder = new PresetBinder() };
                     axisDofList = (List<AxisDofData>)formatter.Deserialize(mem);
                     AxisGameData axisGameData = (AxisGameData)formatter.Deserialize(mem);
 

@@ -82,14 +82,16 @@ namespace GameInput
             using (GraphicsPath path = RoundedRect(rect, Radius))
             {
                 // Active outranks hover, which outranks the normal colour.
-                e.Graphics.FillPath(new SolidBrush(active ? ActiveColor : mouseHover ? HoverColor : MainColor), path);
+                using (Brush brush = new SolidBrush(active ? ActiveColor : mouseHover ? HoverColor : MainColor))
+                    e.Graphics.FillPath(brush, path);
             }
 
             if (Border) {
 
                 using (GraphicsPath path = RoundedRect(rect, Radius))
                 {
-                    e.Graphics.DrawPath(new Pen(Color.FromArgb(66, 73, 97)), path);
+                    using (Pen pen = new Pen(Color.FromArgb(66, 73, 97)))
+                        e.Graphics.DrawPath(pen, path);
                 }
             }
 
@@ -101,13 +103,15 @@ namespace GameInput
                 // to.
                 using (GraphicsPath path = RoundedRect(fonRect, 4))
                 {
-                    e.Graphics.FillPath(new SolidBrush(active ? fonActiveColor : fonColor), path);
+                    using (Brush brush = new SolidBrush(active ? fonActiveColor : fonColor))
+                        e.Graphics.FillPath(brush, path);
                 }
             }
 
             if (fonCircle) {
 
-                e.Graphics.FillEllipse(new SolidBrush(active ? fonActiveColor : fonColor), fonPoint.X, fonPoint.Y, fonSize.Width, fonSize.Height);
+                using (Brush brush = new SolidBrush(active ? fonActiveColor : fonColor))
+                    e.Graphics.FillEllipse(brush, fonPoint.X, fonPoint.Y, fonSize.Width, fonSize.Height);
             }
 
             // The icon is drawn only when both images are set; setting just one draws nothing.
@@ -127,7 +131,8 @@ namespace GameInput
                 textPoint = new Point((int)(Width / 2 - textSize.Width / 2), (int)(Height / 2 - textSize.Height / 2));
             }
 
-            e.Graphics.DrawString(Text, Font, new SolidBrush(ForeColor), textPoint);
+            using (Brush brush = new SolidBrush(ForeColor))
+                e.Graphics.DrawString(Text, Font, brush, textPoint);
 
 
             base.OnPaint(e);

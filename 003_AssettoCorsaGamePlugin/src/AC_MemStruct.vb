@@ -142,21 +142,21 @@ Public Class AC_MemStruct
     ''' </summary>
     <StructLayout(LayoutKind.Sequential, Pack:=4)> Public Structure SPageFileStatic
         <MarshalAs(UnmanagedType.ByValTStr, sizeconst:=10)> _
-        Public smVersion() As String
+        Public smVersion As String
         <MarshalAs(UnmanagedType.ByValTStr, sizeconst:=10)> _
-        Public acVersion() As String
+        Public acVersion As String
         Public numberOfSessions As Int32
         Public numCars As Int32
         <MarshalAs(UnmanagedType.ByValTStr, sizeconst:=10)> _
-        Public carModel() As String
+        Public carModel As String
         <MarshalAs(UnmanagedType.ByValTStr, sizeconst:=10)> _
-        Public track() As String
+        Public track As String
         <MarshalAs(UnmanagedType.ByValTStr, sizeconst:=10)> _
-        Public playerName() As String
+        Public playerName As String
         <MarshalAs(UnmanagedType.ByValTStr, sizeconst:=10)> _
-        Public playerSurname() As String
+        Public playerSurname As String
         <MarshalAs(UnmanagedType.ByValTStr, sizeconst:=10)> _
-        Public playerNick() As String
+        Public playerNick As String
         Public sectorCount As Int32
 
         Public maxTorque As Single
@@ -174,10 +174,10 @@ Public Class AC_MemStruct
         Public packetId As Int32
         Public status As Int32
         Public session As Int32
-        <MarshalAs(UnmanagedType.ByValTStr, sizeconst:=10)> Public currentTime() As String
-        <MarshalAs(UnmanagedType.ByValTStr, sizeconst:=10)> Public lastTime() As String
-        <MarshalAs(UnmanagedType.ByValTStr, sizeconst:=10)> Public bestTime() As String
-        <MarshalAs(UnmanagedType.ByValTStr, sizeconst:=10)> Public split() As String
+        <MarshalAs(UnmanagedType.ByValTStr, sizeconst:=10)> Public currentTime As String
+        <MarshalAs(UnmanagedType.ByValTStr, sizeconst:=10)> Public lastTime As String
+        <MarshalAs(UnmanagedType.ByValTStr, sizeconst:=10)> Public bestTime As String
+        <MarshalAs(UnmanagedType.ByValTStr, sizeconst:=10)> Public split As String
 
         Public completedLaps As Int32
         Public position As Int32
@@ -192,7 +192,7 @@ Public Class AC_MemStruct
         Public currentSectorIndex As Int32
         Public lastSectorTime As Int32
         Public numberOfLaps As Int32
-        <MarshalAs(UnmanagedType.ByValTStr, sizeconst:=32)> Public tyreCompound() As String
+        <MarshalAs(UnmanagedType.ByValTStr, sizeconst:=32)> Public tyreCompound As String
         Public replayTimeMultiplier As Single
         Public normalizedCarPosition As Single
         Public carCoordinates As mVec

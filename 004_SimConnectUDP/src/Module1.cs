@@ -15,12 +15,12 @@ namespace SimConnect_UDP
     {
         const int S_OK = 0;
         public static int hr = 0;
-        public static int hSimConnect = 0;
+        public static IntPtr hSimConnect = IntPtr.Zero;
         /// <summary>
         /// The handle being replaced on reconnect, which CloseConnection releases in the
         /// background.
         /// </summary>
-        public static int hSimConnectOld = 0;
+        public static IntPtr hSimConnectOld = IntPtr.Zero;
         const int DEFINITION_1 = 0;
         /// <summary>
         /// Fixed UDP destination port on TargetIP; this is not read from the config file.
@@ -146,19 +146,19 @@ namespace SimConnect_UDP
         public static string LastMessage;
 
         [DllImport("SimConnect.dll", CallingConvention = CallingConvention.StdCall, CharSet = CharSet.Ansi)]
-        public static extern int SimConnect_AddToDataDefinition(int hSimConnect, int DefineID, string DatumName, string UnitsName, int DatumType, float fEpsilon = 0, int DatumID = 0);
+        public static extern int SimConnect_AddToDataDefinition(IntPtr hSimConnect, int DefineID, string DatumName, string UnitsName, int DatumType, float fEpsilon = 0, int DatumID = 0);
 
         [DllImport("SimConnect.dll", CallingConvention = CallingConvention.StdCall, CharSet = CharSet.Ansi)]
-        public static extern uint SimConnect_Open(ref uint hSimConnect, string AppName, uint hWnd, uint UserEventWin32, uint hEventHandle, int ConfigIndex);
+        public static extern uint SimConnect_Open(ref IntPtr hSimConnect, string AppName, uint hWnd, uint UserEventWin32, uint hEventHandle, int ConfigIndex);
 
         [DllImport("SimConnect.dll", CallingConvention = CallingConvention.StdCall, CharSet = CharSet.Ansi)]
-        public static extern uint SimConnect_Close(int hSimConnect);
+        public static extern uint SimConnect_Close(IntPtr hSimConnect);
 
         [DllImport("SimConnect.dll", CallingConvention = CallingConvention.StdCall, CharSet = CharSet.Ansi)]
-        public static extern int SimConnect_GetNextDispatch(int hSimConnect, ref IntPtr ppData, ref IntPtr pcbData);
+        public static extern int SimConnect_GetNextDispatch(IntPtr hSimConnect, ref IntPtr ppData, ref IntPtr pcbData);
 
         [DllImport("SimConnect.dll", CallingConvention = CallingConvention.StdCall, CharSet = CharSet.Ansi)]
-        public static extern uint SimConnect_RequestDataOnSimObjectType(uint hSimConnect, int RequestID, uint DefineID, uint dwRadiusMeters, uint ObjectType);
+        public static extern uint SimConnect_RequestDataOnSimObjectType(IntPtr hSimConnect, int RequestID, uint DefineID, uint dwRadiusMeters, uint ObjectType);
 
         [STAThread]
         public static void Main()
@@ -169,7 +169,7 @@ namespace SimConnect_UDP
             try
             {
                 string ConfigFileName = EnsureSlash(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData)) + "SimTools\\MFS2020\\SimConnect_UDP_config.txt";
-                var FileReader = new Computer().FileSystem.OpenTextFileReader(ConfigFileName);
+                using var FileReader = new Computer().FileSystem.OpenTextFileReader(ConfigFileName);
                 while (FileReader.Peek() != -1)
                 {
                     var ConfigText = FileReader.ReadLine();
@@ -241,17 +241,17 @@ namespace SimConnect_UDP
                     try
                     {
                         hSimConnectOld = hSimConnect;
-                        // checked makes a negative stored handle throw here, and the catch treats
-                        // that like a failed open.
-                        uint hSimConnectUint = checked((uint)hSimConnect);
-                        uint hrUint = SimConnect_Open(ref hSimConnectUint, "SimConnect_UDP", 0, 0, 0, -1);
-                        hSimConnect = checked((int)hSimConnectUint);
+                        // The handle is pointer-sized, and it replaces the stored one only once
+                        // the open has succeeded.
+                        IntPtr hSimConnectNew = hSimConnect;
+                        uint hrUint = SimConnect_Open(ref hSimConnectNew, "SimConnect_UDP", 0, 0, 0, -1);
                         // A failure HRESULT has its high bit set, so the checked cast throws and
                         // is reported as an open exception instead of leaving SimConnected false
                         // quietly.
                         hr = checked((int)hrUint);
                         if (hr == S_OK)
                         {
+                            hSimConnect = hSimConnectNew;
                             SimConnected = true;
                         }
                     }
@@ -314,7 +314,7 @@ namespace SimConnect_UDP
                     // A new request is sent on every loop pass, and one dispatch message is read
                     // per pass. Any other message type, or a failed dispatch, leaves SimData
                     // unchanged, so the previous values are sent again.
-                    hr = checked((int)SimConnect_RequestDataOnSimObjectType((uint)hSimConnect, (int)DATA_REQUEST_ID.DATA_REQUEST_POSITION, (uint)DEFINITION_1, 0, 0));
+                    hr = checked((int)SimConnect_RequestDataOnSimObjectType(hSimConnect, (int)DATA_REQUEST_ID.DATA_REQUEST_POSITION, (uint)DEFINITION_1, 0, 0));
                     IntPtr pData = new IntPtr();
                     IntPtr pcbData = new IntPtr();
                     hr = SimConnect_GetNextDispatch(hSimConnect, ref pData, ref pcbData);
@@ -404,8 +404,8 @@ namespace SimConnect_UDP
             // Copied once at start, so a later reconnect that changes hSimConnectOld does not
             // redirect this worker. A zero handle means there is nothing to close and the worker
             // exits at once.
-            int SimConnectionOld = hSimConnectOld;
-            while (SimConnectionOld != 0)
+            IntPtr SimConnectionOld = hSimConnectOld;
+            while (SimConnectionOld != IntPtr.Zero)
             {
                 try
                 {

@@ -19,8 +19,8 @@ namespace MFS2020_GamePlugin
         private static Thread th = null;
 
         public static int hr;
-        public static int hSimConnect;
-        public static int hSimConnectOld;
+        public static IntPtr hSimConnect;
+        public static IntPtr hSimConnectOld;
         public static Module1.SimDataStructure SimData;
 
         public enum DATA_REQUEST_ID : int
@@ -144,19 +144,19 @@ namespace MFS2020_GamePlugin
         public static string LastMessage;
 
         [DllImport("SetUp\\Plugins\\SimConnect.dll", CharSet = CharSet.Ansi, CallingConvention = CallingConvention.StdCall)]
-        public static extern int SimConnect_AddToDataDefinition([In] int hSimConnect, [In] int DefineID, string DatumName, string UnitsName, [In] int DatumType, [In] float fEpsilon = 0f, [In] int DatumID = 0);
+        public static extern int SimConnect_AddToDataDefinition([In] IntPtr hSimConnect, [In] int DefineID, string DatumName, string UnitsName, [In] int DatumType, [In] float fEpsilon = 0f, [In] int DatumID = 0);
 
         [DllImport("SetUp\\Plugins\\SimConnect.dll", CharSet = CharSet.Ansi, CallingConvention = CallingConvention.StdCall)]
-        public static extern uint SimConnect_Open(ref uint hSimConnect, string AppName, uint hWnd, uint UserEventWin32, uint hEventHandle, [In] int ConfigIndex);
+        public static extern uint SimConnect_Open(ref IntPtr hSimConnect, string AppName, uint hWnd, uint UserEventWin32, uint hEventHandle, [In] int ConfigIndex);
 
         [DllImport("SetUp\\Plugins\\SimConnect.dll", CharSet = CharSet.Ansi, CallingConvention = CallingConvention.StdCall)]
-        public static extern uint SimConnect_Close([In] int hSimConnect);
+        public static extern uint SimConnect_Close([In] IntPtr hSimConnect);
 
         [DllImport("SetUp\\Plugins\\SimConnect.dll", CharSet = CharSet.Ansi, CallingConvention = CallingConvention.StdCall)]
-        public static extern int SimConnect_GetNextDispatch([In] int hSimConnect, ref IntPtr ppData, ref IntPtr pcbData);
+        public static extern int SimConnect_GetNextDispatch([In] IntPtr hSimConnect, ref IntPtr ppData, ref IntPtr pcbData);
 
         [DllImport("SetUp\\Plugins\\SimConnect.dll", CharSet = CharSet.Ansi, CallingConvention = CallingConvention.StdCall)]
-        public static extern uint SimConnect_RequestDataOnSimObjectType([In] uint hSimConnect, [In] int RequestID, [In] uint DefineID, [In] uint dwRadiusMeters, [In] uint ObjectType);
+        public static extern uint SimConnect_RequestDataOnSimObjectType([In] IntPtr hSimConnect, [In] int RequestID, [In] uint DefineID, [In] uint dwRadiusMeters, [In] uint ObjectType);
 
         // Tasks:
         // 1. Connect to SimConnect
@@ -166,7 +166,7 @@ namespace MFS2020_GamePlugin
         // 5. Execute procedures 2 and 3 in a loop with a predefined scan rate in the thread
         public static void start()
         {
-            uint num;
+            IntPtr num;
             int num2;
             // stop closed the client and set terminated: a later game session starts afresh,
             // without the last session's sim data.
@@ -177,20 +177,23 @@ namespace MFS2020_GamePlugin
             try
             {
                 // The current handle is kept so CloseConnection can release it once a new one is
-                // opened.
+                // opened. The handle is pointer-sized, and it replaces the stored one only once
+                // the open has succeeded.
                 Module1.hSimConnectOld = Module1.hSimConnect;
-                num = checked((uint)Module1.hSimConnect);
+                num = Module1.hSimConnect;
                 // An index of -1 asks SimConnect for the local default connection. A nonzero
                 // return leaves SimConnected false, and the worker loop retries the open.
                 num2 = (int)Module1.SimConnect_Open(ref num, "SimConnect_UDP", 0U, 0U, 0U, -1);
                 File.AppendAllLines("logs.txt", new string[] { "SimConnect_UDP" });
 
-                Module1.hSimConnect = checked((int)num);
                 // Passing through uint keeps a failure HRESULT with the high bit set from throwing
                 // on the checked cast; any nonzero code counts as failure.
                 Module1.hr = checked((int)((uint)num2));
                 if (Module1.hr == 0)
+                {
+                    Module1.hSimConnect = num;
                     Module1.SimConnected = true;
+                }
             }
             catch (Exception ex)
             {
@@ -250,16 +253,18 @@ namespace MFS2020_GamePlugin
                             // Same open sequence as in start; kept in step so the handle passed to
                             // CloseConnection is always the one just replaced.
                             hSimConnectOld = hSimConnect;
-                            uint handle = checked((uint)hSimConnect);
+                            IntPtr handle = hSimConnect;
                             int result = (int)SimConnect_Open(ref handle, "SimConnect_UDP", 0U, 0U, 0U, -1);
                             File.AppendAllLines("logs.txt", new string[] { "SimConnect_UDP" });
 
-                            hSimConnect = checked((int)handle);
                             // hr is reused for every SimConnect call, so it only ever holds the
                             // latest result.
                             hr = checked((int)((uint)result));
                             if (hr == 0)
+                            {
+                                hSimConnect = handle;
                                 SimConnected = true;
+                            }
                         }
                         catch (Exception ex)
                         {
@@ -325,7 +330,7 @@ namespace MFS2020_GamePlugin
                             // A fresh by-type request goes out every cycle, and each pass reads at
                             // most one dispatch, so replies can queue up when the sim answers
                             // faster than this loop drains them.
-                            hr = checked((int)SimConnect_RequestDataOnSimObjectType((uint)hSimConnect, 0, 0U, 0U, 0U));
+                            hr = checked((int)SimConnect_RequestDataOnSimObjectType(hSimConnect, 0, 0U, 0U, 0U));
                             IntPtr pData = IntPtr.Zero;
                             IntPtr intPtr = IntPtr.Zero;
                             // pData points into SimConnect's own buffer and is only valid until
@@ -437,6 +442,10 @@ namespace MFS2020_GamePlugin
             {
                 // Any exception from closing is ignored, so stop never throws.
                 UDPClient.Close();
+                // The SimConnect connection is closed too; the next start opens a new one.
+                if (hSimConnect != IntPtr.Zero)
+                    SimConnect_Close(hSimConnect);
+                hSimConnect = IntPtr.Zero;
             }
             catch
             {
@@ -451,8 +460,8 @@ namespace MFS2020_GamePlugin
         {
             // The handle is copied on entry, so a later reopen that changes hSimConnectOld does
             // not redirect this loop.
-            int num = hSimConnectOld;
-            while (num != 0)
+            IntPtr num = hSimConnectOld;
+            while (num != IntPtr.Zero)
             {
                 try
                 {

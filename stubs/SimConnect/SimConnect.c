@@ -24,9 +24,9 @@ typedef struct {
     unsigned char msg[40 + 8 * MAX_DATUM];
 } Conn;
 
-static Conn conns[MAX_CONN]; /* handle = index + 1 */
+static Conn conns[MAX_CONN]; /* a handle is pointer-sized, as the real HANDLE: &conns[i] */
 
-static Conn *conn(int h) { return h > 0 && h <= MAX_CONN && conns[h - 1].open ? &conns[h - 1] : NULL; }
+static Conn *conn(void *h) { Conn *c = h; return c >= conns && c < conns + MAX_CONN && c->open ? c : NULL; }
 
 static double datum_value(FILE *f, const char *name)
 {
@@ -39,7 +39,7 @@ static double datum_value(FILE *f, const char *name)
     return 0;
 }
 
-unsigned SimConnect_Open(unsigned *phSimConnect, const char *name, unsigned hWnd, unsigned userEventWin32, unsigned hEventHandle, int configIndex)
+unsigned SimConnect_Open(void **phSimConnect, const char *name, unsigned hWnd, unsigned userEventWin32, unsigned hEventHandle, int configIndex)
 {
     const char *path = getenv("SIMCONNECT_STUB_DATA");
     FILE *f = path ? fopen(path, "r") : NULL;
@@ -49,13 +49,13 @@ unsigned SimConnect_Open(unsigned *phSimConnect, const char *name, unsigned hWnd
         if (!conns[i].open) {
             memset(&conns[i], 0, sizeof conns[i]);
             conns[i].open = 1;
-            *phSimConnect = i + 1;
+            *phSimConnect = &conns[i];
             return S_OK;
         }
     return E_FAIL;
 }
 
-unsigned SimConnect_Close(int h)
+unsigned SimConnect_Close(void *h)
 {
     Conn *c = conn(h);
     if (!c) return E_FAIL;
@@ -63,7 +63,7 @@ unsigned SimConnect_Close(int h)
     return S_OK;
 }
 
-int SimConnect_AddToDataDefinition(int h, int defineId, const char *datumName, const char *unitsName, int datumType, float epsilon, int datumId)
+int SimConnect_AddToDataDefinition(void *h, int defineId, const char *datumName, const char *unitsName, int datumType, float epsilon, int datumId)
 {
     Conn *c = conn(h);
     if (!c || c->ndatums == MAX_DATUM) return E_FAIL;
@@ -73,7 +73,7 @@ int SimConnect_AddToDataDefinition(int h, int defineId, const char *datumName, c
     return S_OK;
 }
 
-unsigned SimConnect_RequestDataOnSimObjectType(unsigned h, int requestId, unsigned defineId, unsigned radiusMeters, unsigned objectType)
+unsigned SimConnect_RequestDataOnSimObjectType(void *h, int requestId, unsigned defineId, unsigned radiusMeters, unsigned objectType)
 {
     Conn *c = conn(h);
     if (!c || c->count == MAX_QUEUE) return E_FAIL;
@@ -86,7 +86,7 @@ unsigned SimConnect_RequestDataOnSimObjectType(unsigned h, int requestId, unsign
 /* One queued reply per call: SIMCONNECT_RECV_SIMOBJECT_DATA_BYTYPE (id 9) with the definition's
  * datums as doubles from byte 40, or SIMCONNECT_RECV_EXCEPTION (id 1) for a definition with no
  * datums. The buffer stays valid until the next call on this handle. */
-int SimConnect_GetNextDispatch(int h, void **ppData, unsigned *pcbData)
+int SimConnect_GetNextDispatch(void *h, void **ppData, unsigned *pcbData)
 {
     Conn *c = conn(h);
     if (!c || c->count == 0) return E_FAIL;

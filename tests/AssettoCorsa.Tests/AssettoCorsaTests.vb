@@ -31,4 +31,23 @@ Public Class AssettoCorsaTests
             Assert.Equal("Speed, 123.5", plugin.Get_Dash1_Output())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub StaticAndGraphicsPagesCarryTheirTextInline()
+        Dim page As New AC_MemStruct.SPageFileStatic With {.carModel = "ks_audi", .numCars = 3}
+        Dim graphic As New AC_MemStruct.SPageFileGraphic With {.tyreCompound = "Soft", .position = 2}
+
+        Dim staticBack = ThroughMemory(page)
+        Dim graphicBack = ThroughMemory(graphic)
+
+        Assert.Equal({"ks_audi", "3", "Soft", "2"}, {staticBack.carModel, staticBack.numCars.ToString(), graphicBack.tyreCompound, graphicBack.position.ToString()})
+    End Sub
+
+    ''' <summary>A page written to unmanaged memory and read back, as from the game's shared memory.</summary>
+    Private Shared Function ThroughMemory(Of T)(page As T) As T
+        Dim buffer = Marshal.AllocHGlobal(Marshal.SizeOf(page))
+        Marshal.StructureToPtr(page, buffer, False)
+        ThroughMemory = CType(Marshal.PtrToStructure(buffer, GetType(T)), T)
+        Marshal.FreeHGlobal(buffer)
+    End Function
 End Class

@@ -5,6 +5,7 @@ using System.Linq;
 using System.Net;
 using System.Net.Sockets;
 using System.Reflection;
+using System.Text;
 using System.Threading;
 using System.Windows.Forms;
 using GameEngine;
@@ -231,6 +232,8 @@ public class DialogTests : IClassFixture<MainWindow>
             });
             MainWindow.Until(() => w.Ui(() => redirect.listBox1.Items.Count) == 1);
             w.Ui(() => redirect.button3.PerformClick());
+            // A mistyped target before it is left out; the session and the good target go on.
+            Settings.userRedirectDatas.Insert(0, new RedirectData("127.0.0.l", port, game));
 
             // The game runs (its plug-in, a process under its name) and sends to its UDP port.
             Directory.CreateDirectory("SetUp/Plugins");
@@ -272,6 +275,52 @@ public class DialogTests : IClassFixture<MainWindow>
                 Settings.userRedirectDatas.RemoveAll(x => x.gameName == game);
                 Settings.Save();
             }
+        }
+    }
+
+    [Fact]
+    public void AGameWithoutItsPlugInAndAPacketThePlugInCannotReadStopNoSession()
+    {
+        GameTelemetry telemetry = (GameTelemetry)w.Field("gameTelemetry");
+        Func<bool> running = () => (bool)typeof(GameTelemetry).GetField("isAnyGameRunning", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(telemetry);
+        Plugin ac = Settings.plugins.Find(p => p.gameName == "AssettoCorsa"), mfs = Settings.plugins.Find(p => p.gameName == "MFS2020");
+        Directory.CreateDirectory("SetUp/Plugins");
+        File.Delete("SetUp/Plugins/AssettoCorsa_GamePlugin.dll");
+        File.Copy("../../../../../001_GameEngine/src/bin/Debug/net48/SetUp/Plugins/MFS2020_GamePlugin.dll", "SetUp/Plugins/MFS2020_GamePlugin.dll", true);
+        Func<string, Process> start = name =>
+        {
+            File.Copy("/bin/sleep", Path.Combine(Path.GetTempPath(), name), true);
+            return Process.Start(Path.Combine(Path.GetTempPath(), name), "30");
+        };
+        ac.processName = "dlgtestac";
+        mfs.processName = "dlgtestmfs";
+        try
+        {
+            // A memory-map game whose plug-in is missing starts and ends without a reader.
+            Process game = start(ac.processName);
+            MainWindow.Until(running);
+            game.Kill();
+            MainWindow.Until(() => !running());
+
+            // The next game is still found; a packet its plug-in cannot parse is skipped.
+            game = start(mfs.processName);
+            MainWindow.Until(running);
+            byte[] bad = Encoding.ASCII.GetBytes("S:" + string.Join(":", Enumerable.Repeat("x", 29)) + ":E"),
+                good = Encoding.ASCII.GetBytes("S:" + string.Join(":", Enumerable.Repeat("0.5", 29)) + ":E");
+            using (UdpClient sender = new UdpClient())
+                for (int i = 0; i < 30 && telemetry.Pitch != 0.5; i++)
+                {
+                    sender.Send(bad, bad.Length, "127.0.0.1", 20778);
+                    sender.Send(good, good.Length, "127.0.0.1", 20778);
+                    Thread.Sleep(300);
+                }
+            Assert.Equal(0.5, telemetry.Pitch);
+            game.Kill();
+            MainWindow.Until(() => !running());
+        }
+        finally
+        {
+            ac.processName = mfs.processName = "";
         }
     }
 

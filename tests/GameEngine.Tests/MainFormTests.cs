@@ -36,6 +36,17 @@ public class MainFormTests : IClassFixture<MainWindow>
     static string Caption(string lang, string key) =>
         File.ReadAllLines(Path.Combine(dir, "SetUp", "Languages", lang + ".ini")).First(x => x.Contains(key)).Split('=')[1].Trim();
 
+    /// <summary>The password window once it shows, answered with the form's own password.</summary>
+    void AnswerPassword(string field)
+    {
+        interPasswordForm password = w.Dialog<interPasswordForm>();
+        w.Ui(() =>
+        {
+            password.passwordText.Text = (string)w.Field(field);
+            password.button1.PerformClick();
+        });
+    }
+
     [Fact]
     public void FiveQuickClicksOnTheLogoOpenThePasswordWindowAndItsPasswordTurnsAdminModeOn()
     {
@@ -53,18 +64,20 @@ public class MainFormTests : IClassFixture<MainWindow>
         {
             for (int i = 0; i < 5; i++)
                 m.BeginInvoke((Action)(() => logo.UserClick()));
-            interPasswordForm password = w.Dialog<interPasswordForm>();
-            w.Ui(() =>
-            {
-                password.passwordText.Text = (string)w.Field("str");
-                password.button1.PerformClick();
-            });
+            AnswerPassword("str");
             MainWindow.Until(() => (bool)w.Field("adminMode"));
             Assert.True(w.Ui(() => m.contextMenu1.MenuItems[1].Visible && m.contextMenu1.MenuItems[3].Visible));
+
+            // Expert mode from the tray asks its own password before it shows the advanced grid.
+            m.BeginInvoke((Action)(() => m.contextMenu1.MenuItems[3].PerformClick()));
+            AnswerPassword("str2");
+            MainWindow.Until(() => w.Ui(() => ((Panel)w.Field("advancedModePanel")).Visible));
         }
         finally
         {
+            w.Ui(() => m.modeCombo.SelectedIndex = 0);
             typeof(mainForm).GetField("adminMode", All).SetValue(m, false);
+            typeof(mainForm).GetField("enExpertMode", All).SetValue(m, false);
         }
     }
 
@@ -230,6 +243,21 @@ public class MainFormTests : IClassFixture<MainWindow>
             Assert.Equal("7F]", LastFrame(log));
             w.Ui(() => Invoke(m, "turnOnTestButton_Click"));
             MainWindow.Until(() => !m.serialInterface1.isComPortOpened());
+
+            // Freed by a save with port "-", it is built again by the next save with a port.
+            SetInterface(1, "[<Motor1a>]");
+            w.Ui(() => m.comCombo.Text = "-");
+            w.Start("saveInterfaceButton_Click");
+            w.Acknowledge();
+            SetInterface(1, "[<Motor1a>]");
+            w.Start("saveInterfaceButton_Click");
+            w.Acknowledge();
+            int frames = File.ReadAllLines(log).Length;
+            w.Ui(() => Invoke(m, "turnOnTestButton_Click"));
+            Thread.Sleep(500);
+            Assert.True(File.ReadAllLines(log).Length > frames + 5);
+            w.Ui(() => Invoke(m, "turnOnTestButton_Click"));
+            MainWindow.Until(() => !m.serialInterface1.isComPortOpened());
         }
         finally
         {
@@ -330,7 +358,7 @@ public class MainFormTests : IClassFixture<MainWindow>
     public void GameDescriptionShowsThePictureOfEachButton()
     {
         mainForm m = w.Main;
-        string second = Path.Combine(dir, "SetUp", "Helps", "Images", "RBR", "2.jpg");
+        string second = Path.Combine(dir, "SetUp", "Helps", "Images", "RBR", "2.jpg"), mfs = Path.Combine(dir, "SetUp", "Helps", "Images", "MFS2020", "1.jpg"), away = Path.Combine(dir, "MFS2020.jpg");
         new System.Drawing.Bitmap(40, 20).Save(second, System.Drawing.Imaging.ImageFormat.Jpeg);
         Func<System.Drawing.Size> shown = () => w.Ui(() => ((PictureBox)w.Field("helpGamePicture")).BackgroundImage.Size);
         try
@@ -341,9 +369,17 @@ public class MainFormTests : IClassFixture<MainWindow>
             Assert.True(w.Ui(() => m.descGameButton2.Visible && !m.descGameButton3.Visible));
             w.Ui(() => m.descGameButton2.UserClick());
             Assert.Equal(new System.Drawing.Size(40, 20), shown());
+
+            // A game whose picture folder is empty shows no picture and no picture buttons.
+            File.Move(mfs, away);
+            Choose("MFS2020");
+            w.Ui(() => m.button6.UserClick());
+            Assert.True(w.Ui(() => !m.descGameButton2.Visible && ((PictureBox)w.Field("helpGamePicture")).BackgroundImage == null));
         }
         finally
         {
+            if (File.Exists(away))
+                File.Move(away, mfs);
             File.Delete(second);
             Choose("-");
         }
@@ -375,11 +411,14 @@ public class StartTests
         MethodInfo main = typeof(mainForm).Assembly.GetType("GameEngine.Program").GetMethod("Main", BindingFlags.NonPublic | BindingFlags.Static);
         Thread first = new Thread(() => main.Invoke(null, null)), second = new Thread(() => main.Invoke(null, null));
         first.SetApartmentState(ApartmentState.STA);
+        // A culture that writes a decimal comma and groups thousands with a point.
+        first.CurrentCulture = new System.Globalization.CultureInfo("de-DE");
         first.Start();
         mainForm m = null;
         Func<Func<object>, object> ui = f => m.Invoke(f);
         MainWindow.Until(() => (m = loadingForm.form?.mainForm) != null && m.IsHandleCreated && (bool)ui(() => typeof(mainForm).GetField("isLoaded", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(m)));
         Assert.True((bool)ui(() => m.Visible && !loadingForm.form.Visible));
+        Assert.False(Settings.pointSeparator);
         Assert.Equal(File.ReadAllLines(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "SetUp", "Languages", "English.ini")).First(x => x.Contains("$Tools")).Split('=')[1].Trim(), ui(() => m.toolsButton.Text));
 
         second.Start();
