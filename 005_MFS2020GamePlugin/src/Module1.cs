@@ -166,8 +166,8 @@ namespace MFS2020_GamePlugin
         // 5. Execute procedures 2 and 3 in a loop with a predefined scan rate in the thread
         public static void start()
         {
-            IntPtr num;
-            int num2;
+            IntPtr handle;
+            int result;
             // stop closed the client and set terminated: a later game session starts afresh,
             // without the last session's sim data.
             terminated = false;
@@ -180,18 +180,18 @@ namespace MFS2020_GamePlugin
                 // opened. The handle is pointer-sized, and it replaces the stored one only once
                 // the open has succeeded.
                 Module1.hSimConnectOld = Module1.hSimConnect;
-                num = Module1.hSimConnect;
+                handle = Module1.hSimConnect;
                 // An index of -1 asks SimConnect for the local default connection. A nonzero
                 // return leaves SimConnected false, and the worker loop retries the open.
-                num2 = (int)Module1.SimConnect_Open(ref num, "SimConnect_UDP", 0U, 0U, 0U, -1);
+                result = (int)Module1.SimConnect_Open(ref handle, "SimConnect_UDP", 0U, 0U, 0U, -1);
                 File.AppendAllLines("logs.txt", new string[] { "SimConnect_UDP" });
 
                 // Passing through uint keeps a failure HRESULT with the high bit set from throwing
                 // on the checked cast; any nonzero code counts as failure.
-                Module1.hr = checked((int)((uint)num2));
+                Module1.hr = checked((int)((uint)result));
                 if (Module1.hr == 0)
                 {
-                    Module1.hSimConnect = num;
+                    Module1.hSimConnect = handle;
                     Module1.SimConnected = true;
                 }
             }
@@ -285,35 +285,35 @@ namespace MFS2020_GamePlugin
                             // Every datum goes into definition 0 as FLOAT64 (type 4), so each
                             // becomes an 8-byte double in the reply. The hr from each call is
                             // overwritten; only an exception marks the connection lost.
-                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "PLANE PITCH DEGREES", "degree", 4, 0.0f, 0);
-                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "PLANE BANK DEGREES", "degree", 4, 0.0f, 1);
-                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "PLANE HEADING DEGREES TRUE", "degree", 4, 0.0f, 2);
-                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "ACCELERATION BODY Z", "gforce", 4, 0.0f, 3);
-                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "ACCELERATION BODY X", "gforce", 4, 0.0f, 4);
-                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "ACCELERATION BODY Y", "gforce", 4, 0.0f, 5);
-                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "ROTATION VELOCITY BODY Z", "degree per second", 4, 0.0f, 6);
-                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "ROTATION VELOCITY BODY X", "degree per second", 4, 0.0f, 7);
-                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "ROTATION VELOCITY BODY Y", "degree per second", 4, 0.0f, 8);
-                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "TOTAL WORLD VELOCITY", "knots", 4, 0.0f, 9);
-                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "GENERAL ENG RPM:1", "rpm", 4, 0.0f, 10);
-                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "PROP RPM:1", "rpm", 4, 0.0f, 11);
-                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "GENERAL ENG RPM:2", "rpm", 4, 0.0f, 12);
-                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "PROP RPM:2", "rpm", 4, 0.0f, 13);
-                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "GENERAL ENG RPM:3", "rpm", 4, 0.0f, 14);
-                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "PROP RPM:3", "rpm", 4, 0.0f, 15);
-                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "GENERAL ENG RPM:4", "rpm", 4, 0.0f, 16);
-                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "PROP RPM:4", "rpm", 4, 0.0f, 17);
-                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "TRAILING EDGE FLAPS LEFT ANGLE", "degree", 4, 0.0f, 18);
-                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "TRAILING EDGE FLAPS RIGHT ANGLE", "degree", 4, 0.0f, 19);
-                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "LEADING EDGE FLAPS LEFT ANGLE", "degree", 4, 0.0f, 20);
-                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "LEADING EDGE FLAPS RIGHT ANGLE", "degree", 4, 0.0f, 21);
-                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "GEAR TOTAL PCT EXTENDED", "percent", 4, 0.0f, 22);
-                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "INDICATED ALTITUDE", "feet", 4, 0.0f, 23);
-                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "PLANE LATITUDE", "degree", 4, 0.0f, 24);
-                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "PLANE LONGITUDE", "degree", 4, 0.0f, 25);
-                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "STALL WARNING", "bool", 4, 0.0f, 26);
-                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "OVERSPEED WARNING", "bool", 4, 0.0f, 27);
-                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "SIM ON GROUND", "bool", 4, 0.0f, 28);
+                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "PLANE PITCH DEGREES", "degree", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 0);
+                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "PLANE BANK DEGREES", "degree", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 1);
+                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "PLANE HEADING DEGREES TRUE", "degree", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 2);
+                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "ACCELERATION BODY Z", "gforce", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 3);
+                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "ACCELERATION BODY X", "gforce", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 4);
+                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "ACCELERATION BODY Y", "gforce", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 5);
+                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "ROTATION VELOCITY BODY Z", "degree per second", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 6);
+                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "ROTATION VELOCITY BODY X", "degree per second", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 7);
+                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "ROTATION VELOCITY BODY Y", "degree per second", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 8);
+                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "TOTAL WORLD VELOCITY", "knots", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 9);
+                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "GENERAL ENG RPM:1", "rpm", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 10);
+                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "PROP RPM:1", "rpm", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 11);
+                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "GENERAL ENG RPM:2", "rpm", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 12);
+                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "PROP RPM:2", "rpm", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 13);
+                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "GENERAL ENG RPM:3", "rpm", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 14);
+                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "PROP RPM:3", "rpm", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 15);
+                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "GENERAL ENG RPM:4", "rpm", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 16);
+                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "PROP RPM:4", "rpm", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 17);
+                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "TRAILING EDGE FLAPS LEFT ANGLE", "degree", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 18);
+                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "TRAILING EDGE FLAPS RIGHT ANGLE", "degree", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 19);
+                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "LEADING EDGE FLAPS LEFT ANGLE", "degree", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 20);
+                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "LEADING EDGE FLAPS RIGHT ANGLE", "degree", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 21);
+                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "GEAR TOTAL PCT EXTENDED", "percent", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 22);
+                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "INDICATED ALTITUDE", "feet", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 23);
+                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "PLANE LATITUDE", "degree", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 24);
+                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "PLANE LONGITUDE", "degree", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 25);
+                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "STALL WARNING", "bool", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 26);
+                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "OVERSPEED WARNING", "bool", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 27);
+                            hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "SIM ON GROUND", "bool", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 28);
                         }
                         catch (Exception ex)
                         {
@@ -330,25 +330,25 @@ namespace MFS2020_GamePlugin
                             // A fresh by-type request goes out every cycle, and each pass reads at
                             // most one dispatch, so replies can queue up when the sim answers
                             // faster than this loop drains them.
-                            hr = checked((int)SimConnect_RequestDataOnSimObjectType(hSimConnect, 0, 0U, 0U, 0U));
+                            hr = checked((int)SimConnect_RequestDataOnSimObjectType(hSimConnect, (int)DATA_REQUEST_ID.DATA_REQUEST_POSITION, 0U, 0U, 0U));
                             IntPtr pData = IntPtr.Zero;
-                            IntPtr intPtr = IntPtr.Zero;
+                            IntPtr pcbData = IntPtr.Zero;
                             // pData points into SimConnect's own buffer and is only valid until
                             // the next dispatch call; the struct is copied out before then.
-                            hr = SimConnect_GetNextDispatch(hSimConnect, ref pData, ref intPtr);
+                            hr = SimConnect_GetNextDispatch(hSimConnect, ref pData, ref pcbData);
                             if (hr == 0)
                             {
                                 SIMCONNECT_RECV simconnect_RECV = (SIMCONNECT_RECV)Marshal.PtrToStructure(pData, typeof(SIMCONNECT_RECV));
                                 // Only replies of type SIMOBJECT_DATA_BYTYPE (9) carry data; any
                                 // other dispatch is skipped and the previous SimData is sent
                                 // again.
-                                if (simconnect_RECV.dwID == 9)
+                                if ((SIMCONNECT_RECV_ID)simconnect_RECV.dwID == SIMCONNECT_RECV_ID.SIMCONNECT_RECV_ID_SIMOBJECT_DATA_BYTYPE)
                                 {
                                     // Step past the 12-byte SIMCONNECT_RECV header to reach the
                                     // by-type data header.
                                     pData += Marshal.SizeOf(simconnect_RECV);
                                     SIMCONNECT_RECV_SIMOBJECT_DATA data = (SIMCONNECT_RECV_SIMOBJECT_DATA)Marshal.PtrToStructure(pData, typeof(SIMCONNECT_RECV_SIMOBJECT_DATA));
-                                    if (data.dwRequestID == 0)
+                                    if ((DATA_REQUEST_ID)data.dwRequestID == DATA_REQUEST_ID.DATA_REQUEST_POSITION)
                                     {
                                         // The payload starts where the last header field would
                                         // begin, so subtracting 4 points at the first datum: the
@@ -460,12 +460,12 @@ namespace MFS2020_GamePlugin
         {
             // The handle is copied on entry, so a later reopen that changes hSimConnectOld does
             // not redirect this loop.
-            IntPtr num = hSimConnectOld;
-            while (num != IntPtr.Zero)
+            IntPtr SimConnectionOld = hSimConnectOld;
+            while (SimConnectionOld != IntPtr.Zero)
             {
                 try
                 {
-                    if (checked((int)SimConnect_Close(num)) == 0)
+                    if (checked((int)SimConnect_Close(SimConnectionOld)) == 0)
                         break;
                 }
                 catch (Exception ex)
