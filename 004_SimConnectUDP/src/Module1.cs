@@ -198,7 +198,7 @@ namespace SimConnect_UDP
             }
             catch (Exception ex)
             {
-                PrintMessage("Read config exception: " + ex.Message.ToString());
+                PrintMessage("Read config exception: " + ex.Message);
             }
             PrintMessage("Packet rate is " + Conversions.ToString(PacketRate) + " Hz");
             PrintMessage("Target IP address is " + TargetIP);
@@ -230,7 +230,7 @@ namespace SimConnect_UDP
                     }
                     catch (Exception ex)
                     {
-                        PrintMessage("Connect exception: " + ex.Message.ToString());
+                        PrintMessage("Connect exception: " + ex.Message);
                         UDPConnected = false;
                         continue;
                     }
@@ -257,7 +257,7 @@ namespace SimConnect_UDP
                     }
                     catch (Exception ex)
                     {
-                        PrintMessage("Open exception: " + ex.Message.ToString());
+                        PrintMessage("Open exception: " + ex.Message);
                         SimConnected = false;
                         continue;
                     }
@@ -267,35 +267,35 @@ namespace SimConnect_UDP
                     ThreadPool.QueueUserWorkItem(CloseConnection);
                     try
                     {
-                        hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "PLANE PITCH DEGREES", "degree", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 0);
-                        hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "PLANE BANK DEGREES", "degree", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 1);
-                        hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "PLANE HEADING DEGREES TRUE", "degree", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 2);
-                        hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "ACCELERATION BODY Z", "gforce", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 3);
-                        hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "ACCELERATION BODY X", "gforce", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 4);
-                        hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "ACCELERATION BODY Y", "gforce", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 5);
-                        hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "ROTATION VELOCITY BODY Z", "degree per second", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 6);
-                        hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "ROTATION VELOCITY BODY X", "degree per second", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 7);
-                        hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "ROTATION VELOCITY BODY Y", "degree per second", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 8);
-                        hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "TOTAL WORLD VELOCITY", "knots", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 9);
-                        hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "GENERAL ENG RPM:1", "rpm", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 10);
-                        hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "PROP RPM:1", "rpm", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 11);
-                        hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "GENERAL ENG RPM:2", "rpm", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 12);
-                        hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "PROP RPM:2", "rpm", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 13);
-                        hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "GENERAL ENG RPM:3", "rpm", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 14);
-                        hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "PROP RPM:3", "rpm", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 15);
-                        hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "GENERAL ENG RPM:4", "rpm", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 16);
-                        hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "PROP RPM:4", "rpm", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 17);
-                        hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "TRAILING EDGE FLAPS LEFT ANGLE", "degree", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 18);
-                        hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "TRAILING EDGE FLAPS RIGHT ANGLE", "degree", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 19);
-                        hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "LEADING EDGE FLAPS LEFT ANGLE", "degree", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 20);
-                        hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "LEADING EDGE FLAPS RIGHT ANGLE", "degree", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 21);
-                        hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "GEAR TOTAL PCT EXTENDED", "percent", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 22);
-                        hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "INDICATED ALTITUDE", "feet", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 23);
-                        hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "PLANE LATITUDE", "degree", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 24);
-                        hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "PLANE LONGITUDE", "degree", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 25);
-                        hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "STALL WARNING", "bool", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 26);
-                        hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "OVERSPEED WARNING", "bool", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 27);
-                        hr = SimConnect_AddToDataDefinition(hSimConnect, 0, "SIM ON GROUND", "bool", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 28);
+                        hr = SimConnect_AddToDataDefinition(hSimConnect, DEFINITION_1, "PLANE PITCH DEGREES", "degree", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 0);
+                        hr = SimConnect_AddToDataDefinition(hSimConnect, DEFINITION_1, "PLANE BANK DEGREES", "degree", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 1);
+                        hr = SimConnect_AddToDataDefinition(hSimConnect, DEFINITION_1, "PLANE HEADING DEGREES TRUE", "degree", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 2);
+                        hr = SimConnect_AddToDataDefinition(hSimConnect, DEFINITION_1, "ACCELERATION BODY Z", "gforce", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 3);
+                        hr = SimConnect_AddToDataDefinition(hSimConnect, DEFINITION_1, "ACCELERATION BODY X", "gforce", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 4);
+                        hr = SimConnect_AddToDataDefinition(hSimConnect, DEFINITION_1, "ACCELERATION BODY Y", "gforce", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 5);
+                        hr = SimConnect_AddToDataDefinition(hSimConnect, DEFINITION_1, "ROTATION VELOCITY BODY Z", "degree per second", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 6);
+                        hr = SimConnect_AddToDataDefinition(hSimConnect, DEFINITION_1, "ROTATION VELOCITY BODY X", "degree per second", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 7);
+                        hr = SimConnect_AddToDataDefinition(hSimConnect, DEFINITION_1, "ROTATION VELOCITY BODY Y", "degree per second", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 8);
+                        hr = SimConnect_AddToDataDefinition(hSimConnect, DEFINITION_1, "TOTAL WORLD VELOCITY", "knots", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 9);
+                        hr = SimConnect_AddToDataDefinition(hSimConnect, DEFINITION_1, "GENERAL ENG RPM:1", "rpm", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 10);
+                        hr = SimConnect_AddToDataDefinition(hSimConnect, DEFINITION_1, "PROP RPM:1", "rpm", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 11);
+                        hr = SimConnect_AddToDataDefinition(hSimConnect, DEFINITION_1, "GENERAL ENG RPM:2", "rpm", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 12);
+                        hr = SimConnect_AddToDataDefinition(hSimConnect, DEFINITION_1, "PROP RPM:2", "rpm", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 13);
+                        hr = SimConnect_AddToDataDefinition(hSimConnect, DEFINITION_1, "GENERAL ENG RPM:3", "rpm", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 14);
+                        hr = SimConnect_AddToDataDefinition(hSimConnect, DEFINITION_1, "PROP RPM:3", "rpm", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 15);
+                        hr = SimConnect_AddToDataDefinition(hSimConnect, DEFINITION_1, "GENERAL ENG RPM:4", "rpm", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 16);
+                        hr = SimConnect_AddToDataDefinition(hSimConnect, DEFINITION_1, "PROP RPM:4", "rpm", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 17);
+                        hr = SimConnect_AddToDataDefinition(hSimConnect, DEFINITION_1, "TRAILING EDGE FLAPS LEFT ANGLE", "degree", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 18);
+                        hr = SimConnect_AddToDataDefinition(hSimConnect, DEFINITION_1, "TRAILING EDGE FLAPS RIGHT ANGLE", "degree", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 19);
+                        hr = SimConnect_AddToDataDefinition(hSimConnect, DEFINITION_1, "LEADING EDGE FLAPS LEFT ANGLE", "degree", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 20);
+                        hr = SimConnect_AddToDataDefinition(hSimConnect, DEFINITION_1, "LEADING EDGE FLAPS RIGHT ANGLE", "degree", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 21);
+                        hr = SimConnect_AddToDataDefinition(hSimConnect, DEFINITION_1, "GEAR TOTAL PCT EXTENDED", "percent", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 22);
+                        hr = SimConnect_AddToDataDefinition(hSimConnect, DEFINITION_1, "INDICATED ALTITUDE", "feet", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 23);
+                        hr = SimConnect_AddToDataDefinition(hSimConnect, DEFINITION_1, "PLANE LATITUDE", "degree", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 24);
+                        hr = SimConnect_AddToDataDefinition(hSimConnect, DEFINITION_1, "PLANE LONGITUDE", "degree", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 25);
+                        hr = SimConnect_AddToDataDefinition(hSimConnect, DEFINITION_1, "STALL WARNING", "bool", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 26);
+                        hr = SimConnect_AddToDataDefinition(hSimConnect, DEFINITION_1, "OVERSPEED WARNING", "bool", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 27);
+                        hr = SimConnect_AddToDataDefinition(hSimConnect, DEFINITION_1, "SIM ON GROUND", "bool", (int)SIMCONNECT_DATATYPE.SIMCONNECT_DATATYPE_FLOAT64, 0.0f, 28);
                         // On success the loop restarts, so the first data request happens one
                         // sleep period after the definitions are added. Only an exception marks
                         // the connection as failed; the HRESULTs stored in hr are not checked.
@@ -303,7 +303,7 @@ namespace SimConnect_UDP
                     }
                     catch (Exception ex)
                     {
-                        PrintMessage("AddToDataDefinition exception: " + ex.Message.ToString());
+                        PrintMessage("AddToDataDefinition exception: " + ex.Message);
                         SimConnected = false;
                         continue;
                     }
@@ -314,7 +314,7 @@ namespace SimConnect_UDP
                     // A new request is sent on every loop pass, and one dispatch message is read
                     // per pass. Any other message type, or a failed dispatch, leaves SimData
                     // unchanged, so the previous values are sent again.
-                    hr = checked((int)SimConnect_RequestDataOnSimObjectType(hSimConnect, (int)DATA_REQUEST_ID.DATA_REQUEST_POSITION, (uint)DEFINITION_1, 0, 0));
+                    hr = checked((int)SimConnect_RequestDataOnSimObjectType(hSimConnect, (int)DATA_REQUEST_ID.DATA_REQUEST_POSITION, DEFINITION_1, 0, 0));
                     IntPtr pData = new IntPtr();
                     IntPtr pcbData = new IntPtr();
                     hr = SimConnect_GetNextDispatch(hSimConnect, ref pData, ref pcbData);
@@ -343,7 +343,7 @@ namespace SimConnect_UDP
                 }
                 catch (Exception ex)
                 {
-                    PrintMessage("GetNextDispatch exception: " + ex.Message.ToString());
+                    PrintMessage("GetNextDispatch exception: " + ex.Message);
                     SimConnected = false;
                     continue;
                 }
@@ -391,7 +391,7 @@ namespace SimConnect_UDP
                 }
                 catch (Exception EX)
                 {
-                    PrintMessage("Send data exception: " + EX.Message.ToString());
+                    PrintMessage("Send data exception: " + EX.Message);
                     // A send failure resets only the SimConnect side and forces a reopen; the UDP
                     // endpoint is kept as it is.
                     SimConnected = false;
@@ -416,7 +416,7 @@ namespace SimConnect_UDP
                 }
                 catch (Exception EX)
                 {
-                    PrintMessage("Close exception: " + EX.Message.ToString());
+                    PrintMessage("Close exception: " + EX.Message);
                 }
                 Thread.Sleep(1000);
             }
