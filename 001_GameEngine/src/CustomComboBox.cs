@@ -172,7 +172,7 @@ namespace GameEngine
 
             // SelectedIndex is -1 when nothing is selected, so red shows then only if the list
             // holds -1.
-            e.Graphics.DrawString(Text.ToString(), Font, (redIndexes.Contains(SelectedIndex))? Brushes.Red : textBrush, 10, Height / 2 - size.Height / 2 + 1);
+            e.Graphics.DrawString(Text, Font, (redIndexes.Contains(SelectedIndex))? Brushes.Red : textBrush, 10, Height / 2 - size.Height / 2 + 1);
 
             // strel must be set, or painting throws. It is drawn 15 px from the right edge and
             // centred vertically.

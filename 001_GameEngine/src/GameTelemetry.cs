@@ -40,7 +40,7 @@ namespace GameEngine
 
         List<string> GetLocalIpAddresses()
         {
-            List<string> list = new List<string>();
+            List<string> addresses = new List<string>();
             try
             {
                 NetworkInterface[] interfaces = NetworkInterface.GetAllNetworkInterfaces();
@@ -55,13 +55,13 @@ namespace GameEngine
                     foreach (UnicastIPAddressInformation ip in netI.GetIPProperties().UnicastAddresses.Where(x => netI.GetIPProperties().GatewayAddresses.Count > 0)) //only interfaces with Gateway
                     {
                         if(ip.Address.AddressFamily == AddressFamily.InterNetwork)
-                            list.Add(ip.Address.ToString().Trim());
+                            addresses.Add(ip.Address.ToString().Trim());
                     }
                 }
             }
             catch { }
 
-            return list;
+            return addresses;
         }
 
 
@@ -397,9 +397,9 @@ namespace GameEngine
                                 // compared trimmed and lower-cased, for example " Game.EXE"
                                 // matches a process named "game.exe".
                                 string[] processNames = plugin.processName.Split(',');
-                                for (int ip = 0; ip < processNames.Length; ip++)
+                                for (int nameIndex = 0; nameIndex < processNames.Length; nameIndex++)
                                 {
-                                    string procName = processNames[ip];
+                                    string procName = processNames[nameIndex];
                                     if (procName.Trim().ToLower() == theprocess.ProcessName.ToLower())
                                     {
                                         // A name that is already tracked is skipped, so a game
@@ -550,9 +550,9 @@ namespace GameEngine
         {
             MLog.Log("StartMemoryHook " + gameName, MLog.LogType.INFO);
 
-            Assembly a;
-            Type t;
-            string cname;
+            Assembly pluginAssembly;
+            Type pluginType;
+            string pluginTypeName;
 
             // Plugins are found by convention: SetUp\Plugins\<game>_GamePlugin.dll holding the
             // type <game>_GamePlugin.GamePlugin. A missing file or type is logged and no reader
@@ -560,10 +560,10 @@ namespace GameEngine
             IPlugin_Game gamePlugin;
             try
             {
-                a = Assembly.LoadFrom(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "SetUp", "Plugins", gameName + "_GamePlugin.dll"));
-                cname = gameName + "_GamePlugin.GamePlugin";
-                t = a.GetType(cname);
-                gamePlugin = (IPlugin_Game)Activator.CreateInstance(t);
+                pluginAssembly = Assembly.LoadFrom(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "SetUp", "Plugins", gameName + "_GamePlugin.dll"));
+                pluginTypeName = gameName + "_GamePlugin.GamePlugin";
+                pluginType = pluginAssembly.GetType(pluginTypeName);
+                gamePlugin = (IPlugin_Game)Activator.CreateInstance(pluginType);
             }
             catch (Exception e)
             {
@@ -648,17 +648,17 @@ namespace GameEngine
         {
             MLog.Log("StartMemoryReader " + gameName, MLog.LogType.INFO);
 
-            Assembly a;
-            Type t;
-            string cname;
+            Assembly pluginAssembly;
+            Type pluginType;
+            string pluginTypeName;
 
             IPlugin_Game gamePlugin;
             try
             {
-                a = Assembly.LoadFrom(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "SetUp", "Plugins", gameName + "_GamePlugin.dll"));
-                cname = gameName + "_GamePlugin.GamePlugin";
-                t = a.GetType(cname);
-                gamePlugin = (IPlugin_Game)Activator.CreateInstance(t);
+                pluginAssembly = Assembly.LoadFrom(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "SetUp", "Plugins", gameName + "_GamePlugin.dll"));
+                pluginTypeName = gameName + "_GamePlugin.GamePlugin";
+                pluginType = pluginAssembly.GetType(pluginTypeName);
+                gamePlugin = (IPlugin_Game)Activator.CreateInstance(pluginType);
             }
             catch (Exception e)
             {
@@ -757,17 +757,17 @@ namespace GameEngine
                 IPEndPoint sender = new IPEndPoint(IPAddress.Any, 0);
 
 
-                EndPoint Remote = (EndPoint)sender;
+                EndPoint Remote = sender;
 
 
-                Assembly a;
-                Type t;
-                string cname;
+                Assembly pluginAssembly;
+                Type pluginType;
+                string pluginTypeName;
 
-                a = Assembly.LoadFrom(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "SetUp", "Plugins", gameName + "_GamePlugin.dll"));
-                cname = gameName + "_GamePlugin.GamePlugin";
-                t = a.GetType(cname);
-                IPlugin_Game gamePlugin = (IPlugin_Game)Activator.CreateInstance(t);
+                pluginAssembly = Assembly.LoadFrom(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "SetUp", "Plugins", gameName + "_GamePlugin.dll"));
+                pluginTypeName = gameName + "_GamePlugin.GamePlugin";
+                pluginType = pluginAssembly.GetType(pluginTypeName);
+                IPlugin_Game gamePlugin = (IPlugin_Game)Activator.CreateInstance(pluginType);
 
                 thData = new Thread(new ThreadStart(() => 
                 {

@@ -131,11 +131,11 @@ namespace GameEngine
                 if (interfaceSerialData.stopBits == "2") st = StopBits.Two;
 
                 MLog.Log("Opening comport "+ interfaceSerialData.comPort, MLog.LogType.INFO);
-                var a = comPort.StartComPort(Convert.ToInt32(interfaceSerialData.comPort), Convert.ToInt32(interfaceSerialData.bitsPerSec), Convert.ToInt32(interfaceSerialData.dataBits), st);
+                var openResult = comPort.StartComPort(Convert.ToInt32(interfaceSerialData.comPort), Convert.ToInt32(interfaceSerialData.bitsPerSec), Convert.ToInt32(interfaceSerialData.dataBits), st);
                 // Waits half a second after opening before anything else uses the port.
                 System.Threading.Thread.Sleep(500);
                 // A result of 0 from StartComPort means the port did not open.
-                if (a == 0)
+                if (openResult == 0)
                 {
                     MLog.Log("Opening comport_error ", MLog.LogType.ERROR);
                     if (showError) MessageBox.Show(Settings.language.errorComPort + interfaceSerialData.comPort, "2DOF Center");
@@ -200,12 +200,12 @@ namespace GameEngine
             if (gameName == "") gameName = this.gameName;
             // Each game has separate axis rows for side A (AxisIndex 0) and side B (AxisIndex 1),
             // in both gameAxes and gameAxes2.
-            AxisDofData[] axes = Settings.gameAxes.Where(x => x.gameName == gameName && x.AxisIndex==0).ToArray();
-            AxisDofData[] axes1 = Settings.gameAxes.Where(x => x.gameName == gameName && x.AxisIndex == 1).ToArray();
-            AxisDofData[] axes2 = Settings.gameAxes2.Where(x => x.gameName == gameName && x.AxisIndex == 0).ToArray();
-            AxisDofData[] axes3 = Settings.gameAxes2.Where(x => x.gameName == gameName && x.AxisIndex == 1).ToArray();
-            AxisGameData agdTmp0 = Settings.gameDatas.Find(x => x.gameName == gameName && x.AxisIndex == 0);
-            AxisGameData agdTmp1 = Settings.gameDatas.Find(x => x.gameName == gameName && x.AxisIndex == 1);
+            AxisDofData[] axesA = Settings.gameAxes.Where(x => x.gameName == gameName && x.AxisIndex==0).ToArray();
+            AxisDofData[] axesB = Settings.gameAxes.Where(x => x.gameName == gameName && x.AxisIndex == 1).ToArray();
+            AxisDofData[] axes2A = Settings.gameAxes2.Where(x => x.gameName == gameName && x.AxisIndex == 0).ToArray();
+            AxisDofData[] axes2B = Settings.gameAxes2.Where(x => x.gameName == gameName && x.AxisIndex == 1).ToArray();
+            AxisGameData gameDataA = Settings.gameDatas.Find(x => x.gameName == gameName && x.AxisIndex == 0);
+            AxisGameData gameDataB = Settings.gameDatas.Find(x => x.gameName == gameName && x.AxisIndex == 1);
             this.gameName = gameName;
 
             double minRoll = 0; double maxRoll = 0; double minPitch = 0; double maxPitch = 0; double maxYaw = 0; double minYaw = 0; double maxHeave=0;double minHeave = 0; double maxSurge = 0; double minSurge = 0; double maxSway = 0; double minSway = 0; double maxextra1 = 0; double maxextra2 = 0; double maxextra3 = 0;
@@ -224,15 +224,15 @@ namespace GameEngine
       
             // Both sides get the same motion ranges. Only their axis rows and wind percentage
             // differ.
-            axisAssignmentsA.SetAxisDofs(axes, axes2, 
+            axisAssignmentsA.SetAxisDofs(axesA, axes2A, 
                 minPitch, maxPitch, minRoll, maxRoll, minYaw, maxYaw, minSurge , maxSurge , minSway , maxSway , minHeave , maxHeave ,
                 minextra1 , maxextra1 , minextra2 , maxextra2 , minextra3 , maxextra3, 
-                agdTmp0.windProc , Settings.windConst? Settings.windCoefAlwaysValue: Settings.windCoefValue, Settings.windConst?1:0 , Settings.windPorog);
+                gameDataA.windProc , Settings.windConst? Settings.windCoefAlwaysValue: Settings.windCoefValue, Settings.windConst?1:0 , Settings.windPorog);
 
-            axisAssignmentsB.SetAxisDofs(axes1, axes3, 
+            axisAssignmentsB.SetAxisDofs(axesB, axes2B, 
                 minPitch, maxPitch, minRoll, maxRoll, minYaw, maxYaw, minSurge, maxSurge, minSway, maxSway, minHeave, maxHeave,
                 minextra1, maxextra1, minextra2, maxextra2, minextra3, maxextra3, 
-                agdTmp1.windProc, Settings.windConst ? Settings.windCoefAlwaysValue : Settings.windCoefValue, Settings.windConst ? 1 : 0, Settings.windPorog);
+                gameDataB.windProc, Settings.windConst ? Settings.windCoefAlwaysValue : Settings.windCoefValue, Settings.windConst ? 1 : 0, Settings.windPorog);
            
         }
         //<Motor1a>2</Motor1a>!!!
@@ -790,30 +790,30 @@ namespace GameEngine
             // start and ignores case.
             var pattern = String.Format("^VID_{0}.PID_{1}", VID, PID);
             var _rx = new System.Text.RegularExpressions.Regex(pattern, System.Text.RegularExpressions.RegexOptions.IgnoreCase);
-            Microsoft.Win32.RegistryKey rk1 = Microsoft.Win32.Registry.LocalMachine;
-            using Microsoft.Win32.RegistryKey rk2 = rk1.OpenSubKey("SYSTEM\\CurrentControlSet\\Enum");
-            foreach (String s3 in rk2.GetSubKeyNames())
+            Microsoft.Win32.RegistryKey localMachine = Microsoft.Win32.Registry.LocalMachine;
+            using Microsoft.Win32.RegistryKey enumKey = localMachine.OpenSubKey("SYSTEM\\CurrentControlSet\\Enum");
+            foreach (String busName in enumKey.GetSubKeyNames())
             {
-                using Microsoft.Win32.RegistryKey rk3 = rk2.OpenSubKey(s3);
+                using Microsoft.Win32.RegistryKey busKey = enumKey.OpenSubKey(busName);
                 // A key that cannot be read is skipped, so the scan still returns the ports it did
                 // find.
                 try
                 {
-                    foreach (String s in rk3.GetSubKeyNames())
+                    foreach (String deviceId in busKey.GetSubKeyNames())
                     {
                         try
                         {
-                            if (_rx.Match(s).Success)
+                            if (_rx.Match(deviceId).Success)
                             {
-                                using Microsoft.Win32.RegistryKey rk4 = rk3.OpenSubKey(s);
-                                foreach (String s2 in rk4.GetSubKeyNames())
+                                using Microsoft.Win32.RegistryKey deviceKey = busKey.OpenSubKey(deviceId);
+                                foreach (String instanceId in deviceKey.GetSubKeyNames())
                                 {
                                     try
                                     {
-                                        using Microsoft.Win32.RegistryKey rk5 = rk4.OpenSubKey(s2);
-                                        string location = (string)rk5.GetValue("LocationInformation");
-                                        using Microsoft.Win32.RegistryKey rk6 = rk5.OpenSubKey("Device Parameters");
-                                        string portName = (string)rk6.GetValue("PortName");
+                                        using Microsoft.Win32.RegistryKey instanceKey = deviceKey.OpenSubKey(instanceId);
+                                        string location = (string)instanceKey.GetValue("LocationInformation");
+                                        using Microsoft.Win32.RegistryKey parametersKey = instanceKey.OpenSubKey("Device Parameters");
+                                        string portName = (string)parametersKey.GetValue("PortName");
                                         if (!string.IsNullOrEmpty(portName) && System.IO.Ports.SerialPort.GetPortNames().Contains(portName) && !listPorts.Contains(portName))
                                             listPorts.Add(portName);
                                     }
@@ -834,7 +834,7 @@ namespace GameEngine
         /// Keeps probe results between calls, so a port is not opened and asked again each time.
         /// Entries keep the VID and PID they were found under.
         /// </summary>
-        static List<ConnectedDevice> cashedDevices = new List<ConnectedDevice>();
+        static List<ConnectedDevice> cachedDevices = new List<ConnectedDevice>();
 
         /// <summary>
         /// Lists the ports that match VID and PID, and asks each new port for its serial number. If
@@ -849,14 +849,14 @@ namespace GameEngine
 
             MLog.Log("GetConnectedDevices2 " + VID.ToString() + " " + PID.ToString(), MLog.LogType.INFO);
             List<string> comPorts = ComPortNamesVidPid(VID, PID);
-            foreach(var a in comPorts)
-                MLog.Log("GetConnectedDevices3 " + a, MLog.LogType.INFO);
+            foreach(var port in comPorts)
+                MLog.Log("GetConnectedDevices3 " + port, MLog.LogType.INFO);
             // Drops cached entries for this VID and PID whose port has gone away. i-- keeps the
             // loop from skipping the entry that shifts into the removed slot.
-            for (int i=0; i<cashedDevices.Count; i++){
-                if (cashedDevices[i].vid == VID && cashedDevices[i].pid == PID &&
-                    !comPorts.Contains("COM" + cashedDevices[i].comPort)){
-                    cashedDevices.RemoveAt(i);
+            for (int i=0; i<cachedDevices.Count; i++){
+                if (cachedDevices[i].vid == VID && cachedDevices[i].pid == PID &&
+                    !comPorts.Contains("COM" + cachedDevices[i].comPort)){
+                    cachedDevices.RemoveAt(i);
                     i--;
                 }
             }
@@ -867,7 +867,7 @@ namespace GameEngine
                 int comNumber = Convert.ToInt32(portname.Replace("COM", ""));
                 // A port that is already cached is not probed again. This includes one cached with
                 // an empty serial.
-                ConnectedDevice cd = cashedDevices.Find(x=> Convert.ToInt32(x.comPort.Replace("COM", "")) == comNumber);
+                ConnectedDevice cd = cachedDevices.Find(x=> Convert.ToInt32(x.comPort.Replace("COM", "")) == comNumber);
                 if(cd!=null){
                     conndev.Add(cd); continue;
                 }
@@ -877,8 +877,8 @@ namespace GameEngine
                 if (stopbits == "2") st = StopBits.Two;
 
                 MLog.Log("GetConnectedDevices3_open " + comNumber.ToString(), MLog.LogType.INFO);
-                var a = cp.StartComPort(comNumber, Convert.ToInt32(baudrate), Convert.ToInt32(databits), st);
-                if (a == 0) continue;
+                var openResult = cp.StartComPort(comNumber, Convert.ToInt32(baudrate), Convert.ToInt32(databits), st);
+                if (openResult == 0) continue;
                 MLog.Log("GetConnectedDevices3_write " + comNumber.ToString(), MLog.LogType.INFO);
                 // The probe sends "INF" and then reads up to 5 bytes after 100 ms. NUL bytes are
                 // removed, so a short reply gives fewer than 5 characters.
@@ -888,12 +888,12 @@ namespace GameEngine
                 cp.Read(data);
                 string serialID = Encoding.ASCII.GetString(data).Replace("\0", "");
                 cp.StopComPort();
-                MLog.Log("GetConnectedDevices3_readed " + serialID.ToString(), MLog.LogType.INFO);
+                MLog.Log("GetConnectedDevices3_readed " + serialID, MLog.LogType.INFO);
                 // Only a reply of 5 or more characters counts as a serial number.
                 if (serialID.Length >= 5)
                 {
                     conndev.Add(new ConnectedDevice { serial = serialID, comPort = comNumber.ToString() });
-                    cashedDevices.Add(new ConnectedDevice { serial = serialID, comPort = comNumber.ToString(), vid = VID, pid = PID });
+                    cachedDevices.Add(new ConnectedDevice { serial = serialID, comPort = comNumber.ToString(), vid = VID, pid = PID });
                     continue;
                 }
 
@@ -902,8 +902,8 @@ namespace GameEngine
 
 
                 MLog.Log("GetConnectedDevices4_open " + comNumber.ToString(), MLog.LogType.INFO);
-                a = cp.StartComPort(comNumber, Convert.ToInt32(baudrate), Convert.ToInt32(databits), st);
-                if (a == 0) continue;
+                openResult = cp.StartComPort(comNumber, Convert.ToInt32(baudrate), Convert.ToInt32(databits), st);
+                if (openResult == 0) continue;
                 MLog.Log("GetConnectedDevices4_write " + comNumber.ToString(), MLog.LogType.INFO);
                 cp.Write("INF");
                 System.Threading.Thread.Sleep(100);
@@ -911,11 +911,11 @@ namespace GameEngine
                 cp.Read(data);
                 serialID = Encoding.ASCII.GetString(data).Replace("\0", "");
                 cp.StopComPort();
-                MLog.Log("GetConnectedDevices4_readed " + serialID.ToString(), MLog.LogType.INFO);
+                MLog.Log("GetConnectedDevices4_readed " + serialID, MLog.LogType.INFO);
                 if (serialID.Length >= 5)
                 {
                     conndev.Add(new ConnectedDevice { serial = serialID, comPort = comNumber.ToString() });
-                    cashedDevices.Add(new ConnectedDevice { serial = serialID, comPort = comNumber.ToString(), vid = VID, pid = PID });
+                    cachedDevices.Add(new ConnectedDevice { serial = serialID, comPort = comNumber.ToString(), vid = VID, pid = PID });
                     continue;
                 }
                 else
@@ -923,7 +923,7 @@ namespace GameEngine
                     // If the second try is also short, the port is still listed and cached, with
                     // an empty serial, so it is not asked again while it stays connected.
                     conndev.Add(new ConnectedDevice { serial = "", comPort = comNumber.ToString() });
-                    cashedDevices.Add(new ConnectedDevice { serial = "", comPort = comNumber.ToString(), vid = VID, pid = PID });
+                    cachedDevices.Add(new ConnectedDevice { serial = "", comPort = comNumber.ToString(), vid = VID, pid = PID });
                 }
             }
             return conndev;
@@ -939,9 +939,9 @@ namespace GameEngine
             List<string> listPorts1 = ComPortNamesVidPid(VID, PID);
             List<string> listPorts2 = ComPortNamesVidPid(VID2, PID2);
             List<string> listPorts3 = ComPortNamesVidPid(VID3, PID3);
-            foreach (var a in listPorts1) if (!listPorts.Contains(a)) listPorts.Add(a);
-            foreach (var a in listPorts2) if (!listPorts.Contains(a)) listPorts.Add(a);
-            foreach (var a in listPorts3) if (!listPorts.Contains(a)) listPorts.Add(a);
+            foreach (var port in listPorts1) if (!listPorts.Contains(port)) listPorts.Add(port);
+            foreach (var port in listPorts2) if (!listPorts.Contains(port)) listPorts.Add(port);
+            foreach (var port in listPorts3) if (!listPorts.Contains(port)) listPorts.Add(port);
             return listPorts;
         }
     }
