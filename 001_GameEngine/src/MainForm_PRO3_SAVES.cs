@@ -25,8 +25,8 @@ namespace GameEngine {
                AxisDofData[] axisDofs = null, AxisGameData gameData = null) {
             // When the caller supplies nothing, both the input list and the game data are looked
             // up here. The lookup matches on gameName and axisIndex. A caller that passes its own
-            // axisDofs must also pass gameData, because only this branch fills gameData and line
-            // 39 writes to it.
+            // axisDofs must also pass gameData, because only this branch fills gameData and the
+            // windProc line below writes to it.
             if (axisDofs == null) {
                 // The colour of button3 picks which of two input lists is edited. Gainsboro
                 // selects gameAxes, and any other colour selects gameAxes2. The game data always

@@ -10,8 +10,7 @@ namespace GameEngine {
                 interfaceSerial = Settings.interfaces[index];
             }
             comCombo.Items.Clear();
-            List<string> comPortList = new List<string>();
-            comPortList = SerialInterface.ComPortNames(interfaceSerial.Vid1, interfaceSerial.Pid1, interfaceSerial.Vid2, interfaceSerial.Pid2, interfaceSerial.Vid3, interfaceSerial.Pid3);
+            List<string> comPortList = SerialInterface.ComPortNames(interfaceSerial.Vid1, interfaceSerial.Pid1, interfaceSerial.Vid2, interfaceSerial.Pid2, interfaceSerial.Vid3, interfaceSerial.Pid3);
             // Index -1 means a caller-supplied interfaceSerial not stored in Settings.interfaces,
             // so the label text and the saved-port check below are skipped.
             if (index != -1) {
@@ -44,9 +43,9 @@ namespace GameEngine {
             // comCombo.Text still shows the stored value.
             if (index != -1) {
                 bool isPortAdded = false;
-                if (Settings.interfaces[index].comPort.ToString() != "") {
+                if (Settings.interfaces[index].comPort != "") {
                     for (int i = 0; i < comCombo.Items.Count; i++) {
-                        if (comCombo.Items[i].ToString() == Settings.interfaces[index].comPort.ToString()) {
+                        if (comCombo.Items[i].ToString() == Settings.interfaces[index].comPort) {
                             isPortAdded = true;
                             break;
                         }
@@ -56,7 +55,7 @@ namespace GameEngine {
                 }
 
                 if (!isPortAdded) {
-                    comCombo.Items.Add(Settings.interfaces[index].comPort.ToString());
+                    comCombo.Items.Add(Settings.interfaces[index].comPort);
                 }
             }
             comCombo.Text = interfaceSerial.comPort == "" ? "-" : interfaceSerial.comPort;

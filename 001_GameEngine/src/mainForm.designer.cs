@@ -50,10 +50,10 @@ namespace GameEngine
 
             if (System.IO.File.Exists(filename))
             {
-                using (System.IO.Stream mem = System.IO.File.Open(filename, System.IO.FileMode.Open))
+                using (System.IO.Stream stream = System.IO.File.Open(filename, System.IO.FileMode.Open))
                 {
                     System.Runtime.Serialization.Formatters.Binary.BinaryFormatter formatter = new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter() { Binder = new PresetBinder() };
-                    InterfaceSerialData data = (InterfaceSerialData)formatter.Deserialize(mem);
+                    InterfaceSerialData data = (InterfaceSerialData)formatter.Deserialize(stream);
                     selectInterface(-1, data);
                     MessageBoxShow(presetsCombo.Text + " " + Settings.language.interfacePresetLoaded);
                 }
@@ -201,19 +201,19 @@ namespace GameEngine
 
         private void forceAxisDofCombo_SelectedIndexChanged(ComboBox procAxisDofCombo, ComboBox forceAxisDofCombo)
         {
-            int previsComboText = procAxisDofCombo.Text == "-" || procAxisDofCombo.Text == "" ? -1 : System.Convert.ToInt32(procAxisDofCombo.Text);
+            int previousProc = procAxisDofCombo.Text == "-" || procAxisDofCombo.Text == "" ? -1 : System.Convert.ToInt32(procAxisDofCombo.Text);
             procAxisDofCombo.Items.Clear();
             procAxisDofCombo.Items.Add("-");
 
             for (int i = 1; i <= (forceAxisDofCombo.Text == "Wind" ? 300 : 100); i++)
                 procAxisDofCombo.Items.Add(i.ToString());
 
-            if (previsComboText != -1)
+            if (previousProc != -1)
             {
-                if (previsComboText > 100 && forceAxisDofCombo.Text != "Wind")
+                if (previousProc > 100 && forceAxisDofCombo.Text != "Wind")
                     procAxisDofCombo.Text = "-";
                 else
-                    procAxisDofCombo.Text = previsComboText.ToString();
+                    procAxisDofCombo.Text = previousProc.ToString();
             }
             else
                 procAxisDofCombo.Text = "-";
@@ -461,8 +461,8 @@ namespace GameEngine
 
         private void dirAxis1aDof1Panel_Click(object sender, EventArgs e)
         {
-            Panel btn = (Panel)sender;
-            btn.BackColor = (btn.BackColor == uncheckColor) ? checkColor : uncheckColor;
+            Panel panel = (Panel)sender;
+            panel.BackColor = (panel.BackColor == uncheckColor) ? checkColor : uncheckColor;
         }
 
         private void langCombo_SelectedIndexChanged(object sender, EventArgs e)
@@ -495,12 +495,11 @@ namespace GameEngine
         {
             if (System.IO.File.Exists(filename))
             {
-                using (System.IO.Stream mem = System.IO.File.Open(filename, System.IO.FileMode.Open))
+                using (System.IO.Stream stream = System.IO.File.Open(filename, System.IO.FileMode.Open))
                 {
-                    List<AxisDofData> axisDofList = new List<AxisDofData>();
                     System.Runtime.Serialization.Formatters.Binary.BinaryFormatter formatter = new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter() { Binder = new PresetBinder() };
-                    axisDofList = (List<AxisDofData>)formatter.Deserialize(mem);
-                    AxisGameData axisGameData = (AxisGameData)formatter.Deserialize(mem);
+                    List<AxisDofData> axisDofList = (List<AxisDofData>)formatter.Deserialize(stream);
+                    AxisGameData axisGameData = (AxisGameData)formatter.Deserialize(stream);
 
                     Settings.mainForm.selectGameAxis("", 0, axisDofList.ToArray(), axisGameData);
                 }
