@@ -164,14 +164,14 @@ namespace GameEngine
                 httpClient.Timeout = TimeSpan.FromSeconds(5000);
                 httpClient.BaseAddress = new Uri(versionInfoForm.updateServer);
 
-                HttpRequestMessage headRequest = new HttpRequestMessage(HttpMethod.Get, "version.ini");
-                var response = await httpClient.SendAsync(headRequest);
+                HttpRequestMessage request = new HttpRequestMessage(HttpMethod.Get, "version.ini");
+                var response = await httpClient.SendAsync(request);
                 // An error page is no version: it throws and is logged below.
                 response.EnsureSuccessStatusCode();
-                string str = await response.Content.ReadAsStringAsync();
-                MLog.Log("Ver: " + str, MLog.LogType.INFO);
+                string serverVersion = await response.Content.ReadAsStringAsync();
+                MLog.Log("Ver: " + serverVersion, MLog.LogType.INFO);
 
-                if (str.Trim() != label60.Text.Replace("Ver.", "").Trim())
+                if (serverVersion.Trim() != label60.Text.Replace("Ver.", "").Trim())
                 {
                     label75.Visible = true;
                 }
@@ -191,8 +191,8 @@ namespace GameEngine
                 httpClient.Timeout = TimeSpan.FromSeconds(5000);
                 httpClient.BaseAddress = new Uri(versionInfoForm.updateServer);
 
-                HttpRequestMessage headRequest = new HttpRequestMessage(HttpMethod.Get, "version_info.txt");
-                var response = await httpClient.SendAsync(headRequest);
+                HttpRequestMessage request = new HttpRequestMessage(HttpMethod.Get, "version_info.txt");
+                var response = await httpClient.SendAsync(request);
                 response.EnsureSuccessStatusCode();
                 byte[] res = await response.Content.ReadAsByteArrayAsync();
                 versionInfo = Encoding.UTF8.GetString(res);

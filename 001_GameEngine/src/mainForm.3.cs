@@ -111,7 +111,7 @@ namespace GameEngine {
             windPorogTrack.Invalidate();
 
             langCombo.Text = Settings.language.lang;
-            shutdownCentNumeric.Value = (decimal)Settings.shutdownValue;
+            shutdownCentNumeric.Value = Settings.shutdownValue;
             redirectPortText.Text = Settings.redirectPort.ToString();
             listenLocalCheck.Checked = Settings.listenLocalPackets;
             logCheck.Checked = Settings.logging;
@@ -119,7 +119,7 @@ namespace GameEngine {
             // Plugin entries start at combo index 2 because "-" and "Default" take indices 0 and
             // 1. The red indexes recorded here must match those positions. A plugin with an empty
             // path is drawn red.
-            int ind = 2;
+            int comboIndex = 2;
             gameCombo.Items.Add("-");
             gameCombo.Items.Add("Default");
             foreach (Plugin pl in Settings.plugins.OrderBy(x => x.gameName)) {
@@ -131,8 +131,8 @@ namespace GameEngine {
                     gameCombo.Items.Add(pl.gameName + "✱");
                 else gameCombo.Items.Add(pl.gameName);
                 if (pl.path == "")
-                    redIndexesGameCombo.Add(ind);
-                ind++;
+                    redIndexesGameCombo.Add(comboIndex);
+                comboIndex++;
             }
 
             gameCombo.SetRedColors(redIndexesGameCombo);
@@ -275,8 +275,8 @@ namespace GameEngine {
             // on an interface by its serial number. In that case the main port counts as connected
             // only if it is among the ports detected for the null interface.
             if (!is6DofConnected && !Settings.deviceSerialInNullInterface) {
-                string d1 = Settings.interfaces[(int)Inters.main].comPort;
-                bool nullCovered = Settings.comPortsForNullInterface.Contains(d1);
+                string mainComPort = Settings.interfaces[(int)Inters.main].comPort;
+                bool nullCovered = Settings.comPortsForNullInterface.Contains(mainComPort);
                 if (serialInterface0 != null) {
                     int indDevice = -1;
                     if (Settings.modelPlatform >= 0 && Settings.modelPlatform <= 4) {
@@ -284,7 +284,7 @@ namespace GameEngine {
                         // ELVODEX main tile, and any other model from 2 to 4 uses modelPlatform -
                         // 1 (e.g. model 3 gives device index 2). Models outside 0..4 leave the
                         // slot untouched.
-                        if (Settings.modelPlatform == 0 || Settings.modelPlatform == 1) indDevice = (int)Devs.D2main;
+                        if (Settings.modelPlatform == (int)ModPl.plM2 || Settings.modelPlatform == (int)ModPl.plM2M4) indDevice = (int)Devs.D2main;
                         else indDevice = Settings.modelPlatform - 1;
                         // When the configured port is not among the detected ports, -1 clears the
                         // main slot, so unplugging the device greys its tile on the next poll.
@@ -294,7 +294,7 @@ namespace GameEngine {
                     }
                 }
                 label77.Visible = !nullCovered && !veter && !remni;
-                button4.Visible = manualDevicesPanel.Visible || (!nullCovered && !Settings.comPortsForNullInterface.Contains(d1) && Settings.comPortsForNullInterface.Count > 0);
+                button4.Visible = manualDevicesPanel.Visible || (!nullCovered && !Settings.comPortsForNullInterface.Contains(mainComPort) && Settings.comPortsForNullInterface.Count > 0);
                 // The port list is rebuilt only when the number of detected ports changes. This
                 // keeps the combo text the user is editing from being reset every second. The
                 // configured port is appended even when it was not detected, so the current
@@ -303,9 +303,9 @@ namespace GameEngine {
                     comUserCombo.Items.Clear();
                     foreach (string com in Settings.comPortsForNullInterface)
                         comUserCombo.Items.Add(com);
-                    if (!comUserCombo.Items.Contains(d1) && d1 != "-" && d1 != "")
-                        comUserCombo.Items.Add(d1);
-                    comUserCombo.Text = d1;
+                    if (!comUserCombo.Items.Contains(mainComPort) && mainComPort != "-" && mainComPort != "")
+                        comUserCombo.Items.Add(mainComPort);
+                    comUserCombo.Text = mainComPort;
                     lastComPortsForNullInterface = new List<string>(Settings.comPortsForNullInterface);
                 }
                 generateComPortString(label77, Settings.comPortsForNullInterface, (int)Inters.main);
@@ -339,28 +339,28 @@ namespace GameEngine {
                 // index.
                 if (devicesIndexInInterface[interfaceIndex] != -1) return;
                 devicesIndexInInterface[interfaceIndex] = devIndex;
-                if (devIndex == 0) {
+                if (devIndex == (int)Devs.D2main) {
                     if (setModelPlatform)
                         Settings.modelPlatform = (int)ModPl.plM2;
                     dev1Picture.BackgroundImage = Resources.p_enabled;
                     dev1Label.ForeColor = Color.White;
                     dev1ImageButton.ForeColor = Color.FromArgb(64, 156, 250);
                 }
-                if (devIndex == 1) {
+                if (devIndex == (int)Devs.D3DOF) {
                     if (setModelPlatform)
                         Settings.modelPlatform = (int)ModPl.plM3;
                     dev2Picture.BackgroundImage = Resources.p_enabled;
                     dev2Label.ForeColor = Color.White;
                     dev2ImageButton.ForeColor = Color.FromArgb(64, 156, 250);
                 }
-                if (devIndex == 2) {
+                if (devIndex == (int)Devs.D4DOF) {
                     if (setModelPlatform)
                         Settings.modelPlatform = (int)ModPl.plM4;
                     dev3Picture.BackgroundImage = Resources.p_enabled;
                     dev3Label.ForeColor = Color.White;
                     dev3ImageButton.ForeColor = Color.FromArgb(64, 156, 250);
                 }
-                if (devIndex == 3) {
+                if (devIndex == (int)Devs.D6DOF) {
                     is6DofConnected = true;
                     // Any 6DOF report sets is6DofConnected right away. The 6DOF tile and the plM6
                     // model are applied only once interfaces second through seventh all hold
@@ -376,13 +376,13 @@ namespace GameEngine {
                         dev4ImageButton.ForeColor = Color.FromArgb(64, 156, 250);
                     }
                 }
-                if (devIndex == 4) {
+                if (devIndex == (int)Devs.Dbelts) {
                     remni = true;
                     dev5Picture.BackgroundImage = Resources.r_enabled;
                     dev5Label.ForeColor = Color.White;
                     dev5ImageButton.ForeColor = Color.FromArgb(64, 156, 250);
                 }
-                if (devIndex == 5) {
+                if (devIndex == (int)Devs.Dwind) {
                     veter = true;
                     dev6Picture.BackgroundImage = Resources.v_enabled;
                     dev6Label.ForeColor = Color.White;
@@ -395,35 +395,35 @@ namespace GameEngine {
                 if (devicesIndexInInterface[interfaceIndex] == -1) return;
                 int dev = devicesIndexInInterface[interfaceIndex];
                 devicesIndexInInterface[interfaceIndex] = -1;
-                if (dev == 0) {
+                if (dev == (int)Devs.D2main) {
                     dev1Picture.BackgroundImage = Resources.p_notenabled;
                     dev1Label.ForeColor = Color.FromArgb(74, 80, 96);
                     dev1ImageButton.ForeColor = Color.FromArgb(66, 73, 97);
                 }
-                if (dev == 1) {
+                if (dev == (int)Devs.D3DOF) {
                     dev2Picture.BackgroundImage = Resources.p_notenabled;
                     dev2Label.ForeColor = Color.FromArgb(74, 80, 96);
                     dev2ImageButton.ForeColor = Color.FromArgb(66, 73, 97);
                 }
-                if (dev == 2) {
+                if (dev == (int)Devs.D4DOF) {
                     dev3Picture.BackgroundImage = Resources.p_notenabled;
                     dev3Label.ForeColor = Color.FromArgb(74, 80, 96);
                     dev3ImageButton.ForeColor = Color.FromArgb(66, 73, 97);
                 }
                 // The 6DOF tile is greyed when any one of its interfaces is cleared, but
                 // is6DofConnected is not reset here.
-                if (dev == 3) {
+                if (dev == (int)Devs.D6DOF) {
                     dev4Picture.BackgroundImage = Resources.p_notenabled;
                     dev4Label.ForeColor = Color.FromArgb(74, 80, 96);
                     dev4ImageButton.ForeColor = Color.FromArgb(66, 73, 97);
                 }
-                if (dev == 4) {
+                if (dev == (int)Devs.Dbelts) {
                     remni = false;
                     dev5Picture.BackgroundImage = Resources.r_notenabled;
                     dev5Label.ForeColor = Color.FromArgb(74, 80, 96);
                     dev5ImageButton.ForeColor = Color.FromArgb(66, 73, 97);
                 }
-                if (dev == 5) {
+                if (dev == (int)Devs.Dwind) {
                     veter = false;
                     dev6Picture.BackgroundImage = Resources.v_notenabled;
                     dev6Label.ForeColor = Color.FromArgb(74, 80, 96);
@@ -604,14 +604,14 @@ namespace GameEngine {
             if (portNames.Count > 0) {
                 // The "COM" prefix is stripped from each port name and the numbers are joined,
                 // e.g. ["COM3", "COM7"] gives "3 / 7".
-                string s1 = portNames[0].Replace("COM", "");
+                string portNumbers = portNames[0].Replace("COM", "");
                 for (int i = 1; i < portNames.Count; i++)
-                    s1 += (" / " + portNames[i].Replace("COM", ""));
+                    portNumbers += (" / " + portNames[i].Replace("COM", ""));
                 lab.ForeColor = Color.LimeGreen;
                 // The ninth interface shares the eighth interface's label text in comDeviceLab.
                 if (index == (int)Inters.ninth)
                     index = (int)Inters.eighth;
-                lab.Text = Settings.language.comDeviceLab[index] + " - " + s1;
+                lab.Text = Settings.language.comDeviceLab[index] + " - " + portNumbers;
             } else {
                 lab.ForeColor = Color.Red;
                 lab.Text = Settings.language.notFoundDevice;

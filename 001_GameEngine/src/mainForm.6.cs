@@ -392,9 +392,9 @@ namespace GameEngine
                 double minExtra2 = 0;
                 double maxExtra3 = 0;
                 double minExtra3 = 0;
-                // The limits come only from the "Default" game entry. If there is none, find stays
+                // The limits come only from the "Default" game entry. If there is none, defaultFound stays
                 // false and the sender thread ends at once without writing any telemetry.
-                bool find = false;
+                bool defaultFound = false;
                 // The game telemetry source is disabled while testing, so the slider values
                 // written below are the only motion input.
                 gameTelemetry.setDisabled(true);
@@ -402,7 +402,7 @@ namespace GameEngine
                 {
                     if (gsd.gameName == "Default")
                     {
-                        find = true;
+                        defaultFound = true;
                         minRoll = gsd.minRoll;
                         maxRoll = gsd.maxRoll;
                         minPitch = gsd.minPitch;
@@ -467,7 +467,7 @@ namespace GameEngine
                     double extra1 = 0;
                     double extra2 = 0;
                     double extra3 = 0;
-                    if (find)
+                    if (defaultFound)
                         while (!terminated)
                         {
                             // TrackBar values may only be read on the UI thread, so they are

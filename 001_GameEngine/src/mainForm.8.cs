@@ -10,6 +10,9 @@ using System.Net.Http;
 using System.Reflection;
 using System.Threading;
 using System.Windows.Forms;
+using IWshRuntimeLibrary;
+using Microsoft.CSharp.RuntimeBinder;
+using File = System.IO.File;
 
 namespace GameEngine
 {
@@ -64,19 +67,19 @@ namespace GameEngine
 			}
 			else
 			{
-				bool flag = false;
+				bool unpatched = false;
 				// The "✱" marker is part of the displayed combo text only. It is stripped
 				// everywhere before the name is used to look up plugins, axis data or help images.
-				string text = gameCombo.Text.Replace("✱", "");
+				string gameName = gameCombo.Text.Replace("✱", "");
 				mayDeletePatchCheck.Visible = false;
-				Plugin plugin = Settings.plugins.Find((Plugin x) => x.gameName == text);
+				Plugin plugin = Settings.plugins.Find((Plugin x) => x.gameName == gameName);
 				if (plugin != null)
 				{
 					// A game counts as unpatched only when it has a plugin entry with an empty
 					// path. Games without a plugin fall through to the delete-style branch.
-					flag = (Settings.plugins.Find((Plugin x) => x.gameName == text).path == "");
+					unpatched = (Settings.plugins.Find((Plugin x) => x.gameName == gameName).path == "");
 				}
-				if (flag)
+				if (unpatched)
 				{
 					patchGameButton.Text = "Настроить";
 					patchGameButton.Visible = true;
@@ -96,7 +99,7 @@ namespace GameEngine
 					patchGameButton.Border = true;
 					// The delete button appears only for a real game, never for "-" or "Default".
 					// The game must also be listed in mayDeletePatchGames, unless adminMode is on.
-					patchGameButton.Visible = (gameCombo.Text != "-" && gameCombo.Text != "Default" && (Settings.mayDeletePatchGames.Contains(text) || adminMode));
+					patchGameButton.Visible = (gameCombo.Text != "-" && gameCombo.Text != "Default" && (Settings.mayDeletePatchGames.Contains(gameName) || adminMode));
 					// The folder line is appended only when the path has non-blank content, so the
 					// " " marker adds nothing to the tooltip.
 					toolTipPatch.SetToolTip(patchGameButton, Settings.language.deletePatchToolTip + ((plugin == null|| !(plugin.path.Trim() != "")) ? "" : ("\n" + plugin.path)));
@@ -104,7 +107,7 @@ namespace GameEngine
 				}
 				// mayDeletePatchCheck is set programmatically here, so its CheckedChanged handler
 				// can run and save settings.
-				mayDeletePatchCheck.Checked = Settings.mayDeletePatchGames.Contains(text);
+				mayDeletePatchCheck.Checked = Settings.mayDeletePatchGames.Contains(gameName);
 				// The redirect button, its label and the preset combo appear only when a game is
 				// selected, not for "-".
 				mainRedirectButton.Visible = (label70.Visible = ((axisPresetCombo.Visible = (gameCombo.Text != "-"))));
@@ -125,13 +128,10 @@ namespace GameEngine
 		void model2DofPanel_Click(object sender, EventArgs e)
 		{
 			this.model2DofCheck.Checked = true;
-			CustomCheckBox customCheckBox = this.model2DoftlCheck;
-			CustomCheckBox customCheckBox2 = this.model3DofCheck;
-			bool flag = false;
-			this.model4DofCheck.Checked = flag;
-			this.model6DofCheck.Checked = flag;
-			customCheckBox2.Checked = flag;
-			customCheckBox.Checked = flag;
+			this.model4DofCheck.Checked = false;
+			this.model6DofCheck.Checked = false;
+			this.model3DofCheck.Checked = false;
+			this.model2DoftlCheck.Checked = false;
 			// modelPlatform indexes the panels in this order: 2Dof = 0, 2Doftl = 1, 3Dof = 2, 4Dof
 			// = 3, 6Dof = 4. Each handler checks its own box and clears the other four, so exactly
 			// one stays checked.
@@ -142,13 +142,10 @@ namespace GameEngine
 		void model2DoftlPanel_MouseClick(object sender, EventArgs e)
 		{
 			this.model2DoftlCheck.Checked = true;
-			CustomCheckBox customCheckBox = this.model2DofCheck;
-			CustomCheckBox customCheckBox2 = this.model3DofCheck;
-			bool flag = false;
-			this.model4DofCheck.Checked = flag;
-			this.model6DofCheck.Checked = flag;
-			customCheckBox2.Checked = flag;
-			customCheckBox.Checked = flag;
+			this.model4DofCheck.Checked = false;
+			this.model6DofCheck.Checked = false;
+			this.model3DofCheck.Checked = false;
+			this.model2DofCheck.Checked = false;
 			Settings.modelPlatform = 1;
 			Settings.Save();
 		}
@@ -156,13 +153,10 @@ namespace GameEngine
 		void model3DofPanel_MouseClick(object sender, EventArgs e)
 		{
 			this.model3DofCheck.Checked = true;
-			CustomCheckBox customCheckBox = this.model2DoftlCheck;
-			CustomCheckBox customCheckBox2 = this.model2DofCheck;
-			bool flag = false;
-			this.model4DofCheck.Checked = flag;
-			this.model6DofCheck.Checked = flag;
-			customCheckBox2.Checked = flag;
-			customCheckBox.Checked = flag;
+			this.model4DofCheck.Checked = false;
+			this.model6DofCheck.Checked = false;
+			this.model2DofCheck.Checked = false;
+			this.model2DoftlCheck.Checked = false;
 			Settings.modelPlatform = 2;
 			Settings.Save();
 		}
@@ -170,13 +164,10 @@ namespace GameEngine
 		void model4DofPanel_MouseClick(object sender, EventArgs e)
 		{
 			this.model4DofCheck.Checked = true;
-			CustomCheckBox customCheckBox = this.model2DoftlCheck;
-			CustomCheckBox customCheckBox2 = this.model3DofCheck;
-			bool flag = false;
-			this.model2DofCheck.Checked = flag;
-			this.model6DofCheck.Checked = flag;
-			customCheckBox2.Checked = flag;
-			customCheckBox.Checked = flag;
+			this.model2DofCheck.Checked = false;
+			this.model6DofCheck.Checked = false;
+			this.model3DofCheck.Checked = false;
+			this.model2DoftlCheck.Checked = false;
 			Settings.modelPlatform = 3;
 			Settings.Save();
 		}
@@ -184,13 +175,10 @@ namespace GameEngine
 		void model6DofproPanel_MouseClick(object sender, EventArgs e)
 		{
 			this.model6DofCheck.Checked = true;
-			CustomCheckBox customCheckBox = this.model2DoftlCheck;
-			CustomCheckBox customCheckBox2 = this.model3DofCheck;
-			bool flag = false;
-			this.model4DofCheck.Checked = flag;
-			this.model2DofCheck.Checked = flag;
-			customCheckBox2.Checked = flag;
-			customCheckBox.Checked = flag;
+			this.model4DofCheck.Checked = false;
+			this.model2DofCheck.Checked = false;
+			this.model3DofCheck.Checked = false;
+			this.model2DoftlCheck.Checked = false;
 			Settings.modelPlatform = 4;
 			Settings.Save();
 		}
@@ -343,9 +331,9 @@ namespace GameEngine
 			// Plugins are found by naming convention: SetUp\Plugins\<game>_GamePlugin.dll must
 			// contain the type <game>_GamePlugin.GamePlugin, in the program's folder as GameTelemetry
 			// loads it.
-			object obj = Assembly.LoadFrom(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "SetUp", "Plugins", game + "_GamePlugin.dll"));
-			string text = game + "_GamePlugin.GamePlugin";
-			Type type = ((Assembly)obj).GetType(text);
+			Assembly assembly = Assembly.LoadFrom(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "SetUp", "Plugins", game + "_GamePlugin.dll"));
+			string typeName = game + "_GamePlugin.GamePlugin";
+			Type type = assembly.GetType(typeName);
 			Game_PluginAPI.IPlugin_Game plugin_game = (Game_PluginAPI.IPlugin_Game)Activator.CreateInstance(type);
 			// The button caption doubles as the patch state. "Настроить" means the game is not
 			// patched yet, and any other caption runs the unpatch branch. It must stay identical
@@ -356,21 +344,21 @@ namespace GameEngine
 				{
 					if (folderBrowserDialog1.ShowDialog() == DialogResult.OK)
 					{
-						bool flag = false;
+						bool patched = false;
 						try
 						{
 							// The folder is passed with a trailing backslash, together with the
 							// loopback address for telemetry. An exception aborts with a message,
 							// while a false result aborts silently; in both cases no settings are
 							// changed.
-							flag = plugin_game.PatchGame(folderBrowserDialog1.SelectedPath + "\\", "127.0.0.1");
+							patched = plugin_game.PatchGame(folderBrowserDialog1.SelectedPath + "\\", "127.0.0.1");
 						}
 						catch
 						{
 							MessageBoxShow("Patching error");
 							return;
 						}
-						if (!flag)
+						if (!patched)
 						{
 							return;
 						}
@@ -403,14 +391,14 @@ namespace GameEngine
 					// As with a folder, a false result aborts and no settings are changed.
 					if (!plugin_game.PatchGame("", ""))
 						return;
-					Plugin plugin2 = Settings.plugins.Find((Plugin x) => x.gameName == game);
+					Plugin plugin = Settings.plugins.Find((Plugin x) => x.gameName == game);
 					// A single space marks a game as patched when the plugin needs no folder. It
 					// is not "", so the game counts as patched, and the Trim check in the tooltip
 					// keeps it from being shown as a path.
-					plugin2.path = " ";
-					plugin2.processName = plugin_game.ProcessName;
-					plugin2.enableMemoryMap = plugin_game.Enable_MemoryMap;
-					plugin2.enableMemoryHook = plugin_game.Enable_MemoryHook;
+					plugin.path = " ";
+					plugin.processName = plugin_game.ProcessName;
+					plugin.enableMemoryMap = plugin_game.Enable_MemoryMap;
+					plugin.enableMemoryHook = plugin_game.Enable_MemoryHook;
 					this.button2.Enabled = false;
 					this.button3.Enabled = true;
 					Settings.savePatches();
@@ -429,12 +417,12 @@ namespace GameEngine
 			}
 			else
 			{
-				Plugin plugin3 = Settings.plugins.Find((Plugin x) => x.gameName == game);
+				Plugin plugin = Settings.plugins.Find((Plugin x) => x.gameName == game);
 				// The stored path is handed to the plugin before it is cleared. Clearing it first
 				// would leave the plugin without the folder it patched.
-				plugin_game.UnPatchGame(plugin3.path);
-				plugin3.path = "";
-				plugin3.processName = "";
+				plugin_game.UnPatchGame(plugin.path);
+				plugin.path = "";
+				plugin.processName = "";
 				Settings.savePatches();
 				this.redIndexesGameCombo.Add(this.gameCombo.SelectedIndex);
 				this.gameCombo.Invalidate();
@@ -450,16 +438,16 @@ namespace GameEngine
 
 		void mayDeletePatchCheck_CheckedChanged(object sender, EventArgs e)
 		{
-			string item = gameCombo.Text.Replace("✱", "");
+			string gameName = gameCombo.Text.Replace("✱", "");
 			// Both branches check membership first, so the list never gets duplicates and Remove
 			// is never called for a missing name. Settings are saved even when nothing changed.
-			if (this.mayDeletePatchCheck.Checked && !Settings.mayDeletePatchGames.Contains(item))
+			if (this.mayDeletePatchCheck.Checked && !Settings.mayDeletePatchGames.Contains(gameName))
 			{
-				Settings.mayDeletePatchGames.Add(item);
+				Settings.mayDeletePatchGames.Add(gameName);
 			}
-			else if (!this.mayDeletePatchCheck.Checked && Settings.mayDeletePatchGames.Contains(item))
+			else if (!this.mayDeletePatchCheck.Checked && Settings.mayDeletePatchGames.Contains(gameName))
 			{
-				Settings.mayDeletePatchGames.Remove(item);
+				Settings.mayDeletePatchGames.Remove(gameName);
 			}
 			Settings.Save();
 		}
@@ -471,34 +459,17 @@ namespace GameEngine
 		void interfaceSettingsButton_Click(object sender, EventArgs e)
 		{
 			this.groupBox1.Visible = !this.groupBox1.Visible;
-			Button button = this.interface0Button;
-			Button button2 = this.interface1Button;
-			Button button3 = this.interface2Button;
-			Button button4 = this.interface3Button;
-			Button button5 = this.interface4Button;
-			Button button6 = this.interface5Button;
-			Button button7 = this.interface6Button;
 			// The interface buttons show only when the group is open and adminMode is on.
-			bool flag = this.groupBox1.Visible && adminMode;
-			Button button8 = this.interface7Button;
-			Button button9 = this.interface8Button;
-			bool visible = flag;
-			button9.Visible = visible;
-			bool flag2 = visible;
-			button8.Visible = flag2;
-			bool flag3 = flag2;
-			button7.Visible = flag3;
-			bool flag4 = flag3;
-			button6.Visible = flag4;
-			bool flag5 = flag4;
-			button5.Visible = flag5;
-			bool flag6 = flag5;
-			button4.Visible = flag6;
-			bool flag7 = flag6;
-			button3.Visible = flag7;
-			bool visible2 = flag7;
-			button2.Visible = visible2;
-			button.Visible = visible2;
+			bool visible = this.groupBox1.Visible && adminMode;
+			this.interface8Button.Visible = visible;
+			this.interface7Button.Visible = visible;
+			this.interface6Button.Visible = visible;
+			this.interface5Button.Visible = visible;
+			this.interface4Button.Visible = visible;
+			this.interface3Button.Visible = visible;
+			this.interface2Button.Visible = visible;
+			this.interface1Button.Visible = visible;
+			this.interface0Button.Visible = visible;
 			this.toolTips[12].SetToolTip(this.interfaceSettingsButton, this.groupBox1.Visible ? Settings.language.closeInterfaceSettingToolTip : Settings.language.openInterfaceSettingToolTip);
 		}
 
@@ -509,8 +480,8 @@ namespace GameEngine
 		/// </summary>
 		public static GraphicsPath RoundedRect(Rectangle bounds, int radius)
 		{
-			int num = radius * 2;
-			Size size = new Size(num, num);
+			int diameter = radius * 2;
+			Size size = new Size(diameter, diameter);
 			Rectangle rect = new Rectangle(bounds.Location, size);
 			GraphicsPath graphicsPath = new GraphicsPath();
 			if (radius == 0)
@@ -521,9 +492,9 @@ namespace GameEngine
 			graphicsPath.AddArc(rect, 180f, 90f);
 			// The corner box moves along the bounds; X and Y are changed one at a time, so each
 			// arc lands in the next corner.
-			rect.X = bounds.Right - num;
+			rect.X = bounds.Right - diameter;
 			graphicsPath.AddArc(rect, 270f, 90f);
-			rect.Y = bounds.Bottom - num;
+			rect.Y = bounds.Bottom - diameter;
 			graphicsPath.AddArc(rect, 0f, 90f);
 			rect.X = bounds.Left;
 			graphicsPath.AddArc(rect, 90f, 90f);
@@ -542,57 +513,26 @@ namespace GameEngine
 		void button4_Click(object sender, EventArgs e)
 		{
 			this.manualDevicesPanel.Visible = !this.manualDevicesPanel.Visible;
-			Button button = this.dev1ImageButton;
-			Button button2 = this.dev2ImageButton;
-			Button button3 = this.dev3ImageButton;
-			Button button4 = this.dev4ImageButton;
-			Button button5 = this.dev5ImageButton;
-			Button button6 = this.dev6ImageButton;
-			PictureBox picture = this.dev1Picture;
-			System.Windows.Forms.Label label = this.dev1Label;
-			PictureBox picture2 = this.dev2Picture;
-			System.Windows.Forms.Label label2 = this.dev2Label;
-			PictureBox picture3 = this.dev3Picture;
-			System.Windows.Forms.Label label3 = this.dev3Label;
-			PictureBox picture4 = this.dev4Picture;
-			System.Windows.Forms.Label label4 = this.dev4Label;
-			PictureBox picture5 = this.dev5Picture;
-			System.Windows.Forms.Label label5 = this.dev5Label;
 			// The device pictures, labels and image buttons are shown only while the manual
 			// devices panel is hidden, the reverse of the panel's state.
-			bool flag = !this.manualDevicesPanel.Visible;
-			this.dev6Picture.Visible = (this.dev6Label.Visible = flag);
-			bool visible = flag;
-			label5.Visible = visible;
-			bool flag2 = visible;
-			picture5.Visible = flag2;
-			bool flag3 = flag2;
-			label4.Visible = flag3;
-			bool flag4 = flag3;
-			picture4.Visible = flag4;
-			bool flag5 = flag4;
-			label3.Visible = flag5;
-			bool flag6 = flag5;
-			picture3.Visible = flag6;
-			bool flag7 = flag6;
-			label2.Visible = flag7;
-			bool flag8 = flag7;
-			picture2.Visible = flag8;
-			bool flag9 = flag8;
-			label.Visible = flag9;
-			bool flag10 = flag9;
-			picture.Visible = flag10;
-			bool flag11 = flag10;
-			button6.Visible = flag11;
-			bool flag12 = flag11;
-			button5.Visible = flag12;
-			bool flag13 = flag12;
-			button4.Visible = flag13;
-			bool flag14 = flag13;
-			button3.Visible = flag14;
-			bool flag15 = flag14;
-			button2.Visible = flag15;
-			button.Visible = flag15;
+			bool visible = !this.manualDevicesPanel.Visible;
+			this.dev6Picture.Visible = (this.dev6Label.Visible = visible);
+			this.dev5Label.Visible = visible;
+			this.dev5Picture.Visible = visible;
+			this.dev4Label.Visible = visible;
+			this.dev4Picture.Visible = visible;
+			this.dev3Label.Visible = visible;
+			this.dev3Picture.Visible = visible;
+			this.dev2Label.Visible = visible;
+			this.dev2Picture.Visible = visible;
+			this.dev1Label.Visible = visible;
+			this.dev1Picture.Visible = visible;
+			this.dev6ImageButton.Visible = visible;
+			this.dev5ImageButton.Visible = visible;
+			this.dev4ImageButton.Visible = visible;
+			this.dev3ImageButton.Visible = visible;
+			this.dev2ImageButton.Visible = visible;
+			this.dev1ImageButton.Visible = visible;
 			if (!this.manualDevicesPanel.Visible)
 			{
 				this.button4.butActiveImage = (this.button4.butImage = Properties.Resources.settings);
@@ -646,7 +586,7 @@ namespace GameEngine
 			}
 			else
 			{
-				bool visible = (this.descGameButton1.Visible = (this.descGameButton2.Visible = (this.descGameButton3.Visible = (this.descGameButton4.Visible = (this.descGameButton5.Visible = false)))));
+				this.descGameButton1.Visible = (this.descGameButton2.Visible = (this.descGameButton3.Visible = (this.descGameButton4.Visible = (this.descGameButton5.Visible = false))));
 			}
 			this.toolTipDescGame.SetToolTip(this.button6, this.gameInfoPanel.Visible ? Settings.language.closeDescriptionGameToolTip : Settings.language.openDescriptionGameToolTip);
 			if (!this.gameInfoPanel.Visible)
@@ -689,8 +629,7 @@ namespace GameEngine
 			this.toolTips[17].SetToolTip(redirectForm.button1, Settings.language.addRedirectPort_ToolTip);
 			redirectForm.gamePort.Text = axisGameData.gamePort.ToString();
 			Settings.language.LoadLanguageToRedirectForm(redirectForm);
-			DialogResult dialogResult = redirectForm.ShowDialog();
-			if (dialogResult == DialogResult.OK)
+			if (redirectForm.ShowDialog() == DialogResult.OK)
 			{
 				// The game port is written only when the dialog returns OK.
 				axisGameData.gamePort = Convert.ToInt32(redirectForm.gamePort.Text);
@@ -723,8 +662,8 @@ namespace GameEngine
 
 		void saveInterfaceUserButton_Click(object sender, EventArgs e)
 		{
-			string text = this.comUserCombo.Text;
-			if (text == "-")
+			string comPort = this.comUserCombo.Text;
+			if (comPort == "-")
 			{
 				// Model 5 is the "no platform" value, used when no COM device is chosen. Saving a
 				// real device while the model is still 5 is refused until a model is picked.
@@ -738,7 +677,7 @@ namespace GameEngine
 			// The current interface is selected before the combo texts change, so
 			// saveInterfaceData writes the new port to interface 0.
 			this.selectInterface(0, null);
-			this.comCombo.Text = (this.comUserCombo.Text = text);
+			this.comCombo.Text = (this.comUserCombo.Text = comPort);
 			this.saveInterfaceData(0, null);
 			MessageBoxShow(Settings.language.dataSaved);
 		}
