@@ -650,42 +650,42 @@ namespace GameEngine
 
         private void interface0Button_Click(object sender, EventArgs e)
         {
-            interface0Button.BackColor = Color.FromArgb(129, 191, 251);
+            interface0Button.BackColor = selectedColor;
             interface1Button.BackColor = interface2Button.BackColor = interface3Button.BackColor = interface4Button.BackColor = interface5Button.BackColor = interface6Button.BackColor =
             interface7Button.BackColor = interface8Button.BackColor = Color.Gainsboro;
 
             presetsCombo.SelectedIndex = -1;
-            selectInterface(0);
+            selectInterface((int)Inters.main);
         }
 
         private void interface1Button_Click(object sender, EventArgs e)
         {
-            interface1Button.BackColor = Color.FromArgb(129, 191, 251);
+            interface1Button.BackColor = selectedColor;
             interface0Button.BackColor = interface2Button.BackColor = interface3Button.BackColor = interface4Button.BackColor = interface5Button.BackColor = interface6Button.BackColor =
             interface7Button.BackColor = interface8Button.BackColor = Color.Gainsboro;
 
             presetsCombo.SelectedIndex = -1;
-            selectInterface(1);
+            selectInterface((int)Inters.second);
         }
 
         private void interface2Button_Click(object sender, EventArgs e)
         {
-            interface2Button.BackColor = Color.FromArgb(129, 191, 251);
+            interface2Button.BackColor = selectedColor;
             interface0Button.BackColor = interface1Button.BackColor = interface3Button.BackColor = interface4Button.BackColor = interface5Button.BackColor = interface6Button.BackColor =
             interface7Button.BackColor = interface8Button.BackColor = Color.Gainsboro;
 
             presetsCombo.SelectedIndex = -1;
-            selectInterface(2);
+            selectInterface((int)Inters.third);
         }
 
         private void interface3Button_Click(object sender, EventArgs e)
         {
-            interface3Button.BackColor = Color.FromArgb(129, 191, 251);
+            interface3Button.BackColor = selectedColor;
             interface0Button.BackColor = interface2Button.BackColor = interface1Button.BackColor = interface4Button.BackColor = interface5Button.BackColor = interface6Button.BackColor =
             interface7Button.BackColor = interface8Button.BackColor = Color.Gainsboro;
 
             presetsCombo.SelectedIndex = -1;
-            selectInterface(3);
+            selectInterface((int)Inters.fourth);
         }
     }
 }

@@ -14,29 +14,29 @@ namespace GameEngine {
     public partial class mainForm : Form {
        
         private void interface4Button_Click(object sender, EventArgs e) {
-            interface4Button.BackColor = Color.FromArgb(129, 191, 251);
+            interface4Button.BackColor = selectedColor;
             interface0Button.BackColor = interface1Button.BackColor = interface3Button.BackColor = interface2Button.BackColor = interface5Button.BackColor =
             interface6Button.BackColor = interface7Button.BackColor = interface8Button.BackColor = Color.Gainsboro;
             // Clearing the preset selection keeps the previous interface's preset from appearing
             // to belong to the newly selected one.
             presetsCombo.SelectedIndex = -1;
-            selectInterface(4, null);
+            selectInterface((int)Inters.fifth, null);
         }
 
         private void interface5Button_Click(object sender, EventArgs e) {
-            interface5Button.BackColor = Color.FromArgb(129, 191, 251);
+            interface5Button.BackColor = selectedColor;
             interface0Button.BackColor = interface1Button.BackColor = interface3Button.BackColor = interface4Button.BackColor = interface2Button.BackColor =
             interface6Button.BackColor = interface7Button.BackColor = interface8Button.BackColor = Color.Gainsboro;
             presetsCombo.SelectedIndex = -1;
-            selectInterface(5, null);
+            selectInterface((int)Inters.sixth, null);
         }
 
         private void interface6Button_Click(object sender, EventArgs e) {
-            interface6Button.BackColor = Color.FromArgb(129, 191, 251);
+            interface6Button.BackColor = selectedColor;
             interface0Button.BackColor = interface1Button.BackColor = interface3Button.BackColor = interface4Button.BackColor = interface5Button.BackColor =
             interface2Button.BackColor = interface7Button.BackColor = interface8Button.BackColor = Color.Gainsboro;
             presetsCombo.SelectedIndex = -1;
-            selectInterface(6, null);
+            selectInterface((int)Inters.seventh, null);
         }
 
         /// <summary>

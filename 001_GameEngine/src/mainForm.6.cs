@@ -20,28 +20,28 @@ namespace GameEngine
         /// </summary>
         private void saveInterfaceButton_Click(object sender, EventArgs e)
         {
-            if (interface0Button.BackColor == Color.FromArgb(129, 191, 251))
+            if (interface0Button.BackColor == selectedColor)
             {
-                saveInterfaceData(0);
+                saveInterfaceData((int)Inters.main);
             }
 
 
-            if (interface1Button.BackColor == Color.FromArgb(129, 191, 251))
-                saveInterfaceData(1);
-            else if (interface2Button.BackColor == Color.FromArgb(129, 191, 251))
-                saveInterfaceData(2);
-            else if (interface3Button.BackColor == Color.FromArgb(129, 191, 251))
-                saveInterfaceData(3);
-            else if (interface4Button.BackColor == Color.FromArgb(129, 191, 251))
-                saveInterfaceData(4);
-            else if (interface5Button.BackColor == Color.FromArgb(129, 191, 251))
-                saveInterfaceData(5);
-            else if (interface6Button.BackColor == Color.FromArgb(129, 191, 251))
-                saveInterfaceData(6);
-            else if (interface7Button.BackColor == Color.FromArgb(129, 191, 251))
-                saveInterfaceData(7);
-            else if (interface8Button.BackColor == Color.FromArgb(129, 191, 251))
-                saveInterfaceData(8);
+            if (interface1Button.BackColor == selectedColor)
+                saveInterfaceData((int)Inters.second);
+            else if (interface2Button.BackColor == selectedColor)
+                saveInterfaceData((int)Inters.third);
+            else if (interface3Button.BackColor == selectedColor)
+                saveInterfaceData((int)Inters.fourth);
+            else if (interface4Button.BackColor == selectedColor)
+                saveInterfaceData((int)Inters.fifth);
+            else if (interface5Button.BackColor == selectedColor)
+                saveInterfaceData((int)Inters.sixth);
+            else if (interface6Button.BackColor == selectedColor)
+                saveInterfaceData((int)Inters.seventh);
+            else if (interface7Button.BackColor == selectedColor)
+                saveInterfaceData((int)Inters.eighth);
+            else if (interface8Button.BackColor == selectedColor)
+                saveInterfaceData((int)Inters.ninth);
             MessageBoxShow(Settings.language.dataSaved);
         }
 

@@ -135,7 +135,7 @@ namespace GameEngine
 			// modelPlatform indexes the panels in this order: 2Dof = 0, 2Doftl = 1, 3Dof = 2, 4Dof
 			// = 3, 6Dof = 4. Each handler checks its own box and clears the other four, so exactly
 			// one stays checked.
-			Settings.modelPlatform = 0;
+			Settings.modelPlatform = (int)ModPl.plM2;
 			Settings.Save();
 		}
 
@@ -146,7 +146,7 @@ namespace GameEngine
 			this.model6DofCheck.Checked = false;
 			this.model3DofCheck.Checked = false;
 			this.model2DofCheck.Checked = false;
-			Settings.modelPlatform = 1;
+			Settings.modelPlatform = (int)ModPl.plM2M4;
 			Settings.Save();
 		}
 
@@ -157,7 +157,7 @@ namespace GameEngine
 			this.model6DofCheck.Checked = false;
 			this.model2DofCheck.Checked = false;
 			this.model2DoftlCheck.Checked = false;
-			Settings.modelPlatform = 2;
+			Settings.modelPlatform = (int)ModPl.plM3;
 			Settings.Save();
 		}
 
@@ -168,7 +168,7 @@ namespace GameEngine
 			this.model6DofCheck.Checked = false;
 			this.model3DofCheck.Checked = false;
 			this.model2DoftlCheck.Checked = false;
-			Settings.modelPlatform = 3;
+			Settings.modelPlatform = (int)ModPl.plM4;
 			Settings.Save();
 		}
 
@@ -179,7 +179,7 @@ namespace GameEngine
 			this.model2DofCheck.Checked = false;
 			this.model3DofCheck.Checked = false;
 			this.model2DoftlCheck.Checked = false;
-			Settings.modelPlatform = 4;
+			Settings.modelPlatform = (int)ModPl.plM6;
 			Settings.Save();
 		}
 
@@ -245,7 +245,7 @@ namespace GameEngine
 			// This keeps edits from being lost or written to the other page; one button shows DOF
 			// 1–6 and the other DOF 7–12.
 			this.saveGameAxis(this.gameCombo.Text.Replace("✱", ""), this.axisAButton.active ? 0 : 1, false, null, null);
-			this.button2.BackColor = Color.FromArgb(129, 191, 251);
+			this.button2.BackColor = selectedColor;
 			this.button3.BackColor = Color.Gainsboro;
 			this.label15.Text = Settings.language.dof1Lab;
 			this.label20.Text = Settings.language.dof2Lab;
@@ -259,7 +259,7 @@ namespace GameEngine
 		void button3_Click(object sender, EventArgs e)
 		{
 			this.saveGameAxis(this.gameCombo.Text.Replace("✱", ""), this.axisAButton.active ? 0 : 1, false, null, null);
-			this.button3.BackColor = Color.FromArgb(129, 191, 251);
+			this.button3.BackColor = selectedColor;
 			this.button2.BackColor = Color.Gainsboro;
 			this.label15.Text = Settings.language.dof7Lab;
 			this.label20.Text = Settings.language.dof8Lab;
@@ -667,18 +667,18 @@ namespace GameEngine
 			{
 				// Model 5 is the "no platform" value, used when no COM device is chosen. Saving a
 				// real device while the model is still 5 is refused until a model is picked.
-				Settings.modelPlatform = 5;
+				Settings.modelPlatform = (int)ModPl.plNone;
 			}
-			else if (Settings.modelPlatform == 5)
+			else if (Settings.modelPlatform == (int)ModPl.plNone)
 			{
 				MessageBoxShow("Выберите модель платформы!");
 				return;
 			}
 			// The current interface is selected before the combo texts change, so
 			// saveInterfaceData writes the new port to interface 0.
-			this.selectInterface(0, null);
+			this.selectInterface((int)Inters.main, null);
 			this.comCombo.Text = (this.comUserCombo.Text = comPort);
-			this.saveInterfaceData(0, null);
+			this.saveInterfaceData((int)Inters.main, null);
 			MessageBoxShow(Settings.language.dataSaved);
 		}
 

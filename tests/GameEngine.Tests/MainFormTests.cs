@@ -179,7 +179,7 @@ public class MainFormTests : IClassFixture<MainWindow>
         string log = Path.Combine(dir, "COM3.window.log");
         Process controller = StartController(log);
         mainForm m = w.Main;
-        InterfaceSerialData main = Settings.interfaces[0], saved = Copy(main);
+        InterfaceSerialData main = Settings.interfaces[(int)Inters.main], saved = Copy(main);
         AxisGameData defaults = Settings.gameDatas.Find(x => x.gameName == "Default" && x.AxisIndex == 0);
         int model = Settings.modelPlatform, windProc = defaults.windProc;
         try
@@ -210,7 +210,7 @@ public class MainFormTests : IClassFixture<MainWindow>
         {
             w.Ui(() => m.serialInterface0?.Free());
             m.serialInterface0 = null;
-            Settings.interfaces[0] = saved;
+            Settings.interfaces[(int)Inters.main] = saved;
             Settings.modelPlatform = model;
             Settings.windConst = false;
             defaults.windProc = windProc;
@@ -225,7 +225,7 @@ public class MainFormTests : IClassFixture<MainWindow>
         string log = Path.Combine(dir, "COM3.window.log");
         Process controller = StartController(log);
         mainForm m = w.Main;
-        InterfaceSerialData saved = Copy(Settings.interfaces[1]);
+        InterfaceSerialData saved = Copy(Settings.interfaces[(int)Inters.second]);
         SerialInterface opened = null;
         try
         {
@@ -263,7 +263,7 @@ public class MainFormTests : IClassFixture<MainWindow>
         {
             w.Ui(() => m.serialInterface1?.Free());
             m.serialInterface1 = null;
-            Settings.interfaces[1] = saved;
+            Settings.interfaces[(int)Inters.second] = saved;
             Settings.Save();
             Stop(controller);
         }
@@ -317,7 +317,7 @@ public class MainFormTests : IClassFixture<MainWindow>
         {
             w.Ui(() => m.model3DofCheck.UserClick());
             Assert.Equal(new[] { false, false, true, false, false }, w.Ui(() => boxes.Select(c => c.Checked).ToArray()));
-            Settings.modelPlatform = 0;
+            Settings.modelPlatform = (int)ModPl.plM2;
             Settings.Load().Wait();
             Assert.Equal((int)ModPl.plM3, Settings.modelPlatform);
         }
