@@ -151,12 +151,12 @@ namespace GameEngine
                 added.Add(game);
                 gameDatas.Add(new AxisGameData(game, 0, Convert.ToInt32(f[3]), Convert.ToInt32(f[4]), Convert.ToInt32(f[6])));
                 gameDatas.Add(new AxisGameData(game, 1, Convert.ToInt32(f[3]), Convert.ToInt32(f[5]), Convert.ToInt32(f[6])));
-                double[] l = f.Skip(7).Select(x => Convert.ToDouble(x, CultureInfo.InvariantCulture)).ToArray();
+                double[] limits = f.Skip(7).Select(x => Convert.ToDouble(x, CultureInfo.InvariantCulture)).ToArray();
                 gameSettings.Add(new GameSettingsData(game)
                 {
-                    minPitch = l[0], maxPitch = l[1], minRoll = l[2], maxRoll = l[3], minYaw = l[4], maxYaw = l[5], minSurge = l[6], maxSurge = l[7],
-                    minSway = l[8], maxSway = l[9], minHeave = l[10], maxHeave = l[11], minExtra1 = l[12], maxExtra1 = l[13],
-                    minExtra2 = l[14], maxExtra2 = l[15], minExtra3 = l[16], maxExtra3 = l[17]
+                    minPitch = limits[0], maxPitch = limits[1], minRoll = limits[2], maxRoll = limits[3], minYaw = limits[4], maxYaw = limits[5], minSurge = limits[6], maxSurge = limits[7],
+                    minSway = limits[8], maxSway = limits[9], minHeave = limits[10], maxHeave = limits[11], minExtra1 = limits[12], maxExtra1 = limits[13],
+                    minExtra2 = limits[14], maxExtra2 = limits[15], minExtra3 = limits[16], maxExtra3 = limits[17]
                 });
                 for (byte side = 0; side < 2; side++)
                     for (int i = 0; i < 48; i++)
@@ -209,7 +209,7 @@ namespace GameEngine
         /// </summary>
         public static void LoadDataFromSelectedModel()
         {
-            string model = modelPlatform <= 1 ? "2Dof" : modelPlatform <= 3 ? "4Dof" : "6Dof";
+            string model = modelPlatform <= (int)ModPl.plM2M4 ? "2Dof" : modelPlatform <= (int)ModPl.plM4 ? "4Dof" : "6Dof";
             string[] modes = { "Min", "Standart", "Max" };
             foreach (AxisGameData d in gameDatas.Where(x => x.axisMode >= 0 && x.axisMode <= 2))
             {

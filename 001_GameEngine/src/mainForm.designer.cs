@@ -17,20 +17,20 @@ namespace GameEngine
         {
             interface0Button.BackColor = interface8Button.BackColor = interface6Button.BackColor = interface1Button.BackColor = interface2Button.BackColor = interface3Button.BackColor
                 = interface4Button.BackColor = interface5Button.BackColor = System.Drawing.Color.Gainsboro;
-            interface7Button.BackColor = System.Drawing.Color.FromArgb(129, 191, 251);
+            interface7Button.BackColor = selectedColor;
             presetsCombo.SelectedIndex = -1;
 
-            selectInterface(7, null);
+            selectInterface((int)Inters.eighth, null);
         }
 
         private void interface8Button_Click(object sender, EventArgs e)
         {
             interface0Button.BackColor = interface7Button.BackColor = interface6Button.BackColor = interface1Button.BackColor = interface2Button.BackColor = interface3Button.BackColor
                 = interface4Button.BackColor = interface5Button.BackColor = System.Drawing.Color.Gainsboro;
-            interface8Button.BackColor = System.Drawing.Color.FromArgb(129, 191, 251);
+            interface8Button.BackColor = selectedColor;
             presetsCombo.SelectedIndex = -1;
 
-            selectInterface(8, null);
+            selectInterface((int)Inters.ninth, null);
         }
 
         private void presetsButton_Click(object sender, EventArgs e)
@@ -88,12 +88,12 @@ namespace GameEngine
 
         }
 
-        private void shutdownCentTrack_ValueChanged(object sender, EventArgs e)
+        private void windCoefAlwaysTrack_ValueChanged(object sender, EventArgs e)
         {
             Settings.windCoefAlwaysValue = windCoefAlwaysTrack.Value;
         }
 
-        private void shutdownCentTrack_MouseUp(object sender, MouseEventArgs e)
+        private void windCoefAlwaysTrack_SaveOnMouseUp(object sender, MouseEventArgs e)
         {
             Settings.Save();
         }
@@ -516,13 +516,13 @@ namespace GameEngine
             else
                 letter = "B";
 
-            if (Settings.modelPlatform == 0 || Settings.modelPlatform == 1)
+            if (Settings.modelPlatform == (int)ModPl.plM2 || Settings.modelPlatform == (int)ModPl.plM2M4)
                 filename = System.IO.Path.GetDirectoryName(Application.ExecutablePath) + @"\SetUp\AxisAssignmentsPresets\" + gameCombo.Text.Replace("✱", "") + @"\" + letter + @"\2Dof\Min\min_preset";
 
-            if (Settings.modelPlatform == 2 || Settings.modelPlatform == 3)
+            if (Settings.modelPlatform == (int)ModPl.plM3 || Settings.modelPlatform == (int)ModPl.plM4)
                 filename = System.IO.Path.GetDirectoryName(Application.ExecutablePath) + @"\SetUp\AxisAssignmentsPresets\" + gameCombo.Text.Replace("✱", "") + @"\" + letter + @"\4Dof\Min\min_preset";
 
-            if (Settings.modelPlatform == 4)
+            if (Settings.modelPlatform == (int)ModPl.plM6)
                 filename = System.IO.Path.GetDirectoryName(Application.ExecutablePath) + @"\SetUp\AxisAssignmentsPresets\" + gameCombo.Text.Replace("✱", "") + @"\" + letter + @"\6Dof\Min\min_preset";
 
             if (System.IO.File.Exists(filename))
@@ -552,13 +552,13 @@ namespace GameEngine
             else
                 letter = "B";
 
-            if (Settings.modelPlatform == 0 || Settings.modelPlatform == 1)
+            if (Settings.modelPlatform == (int)ModPl.plM2 || Settings.modelPlatform == (int)ModPl.plM2M4)
                 filename = System.IO.Path.GetDirectoryName(Application.ExecutablePath) + @"\SetUp\AxisAssignmentsPresets\" + gameCombo.Text.Replace("✱", "") + @"\" + letter + @"\2Dof\Standart\standart_preset";
 
-            if (Settings.modelPlatform == 2 || Settings.modelPlatform == 3)
+            if (Settings.modelPlatform == (int)ModPl.plM3 || Settings.modelPlatform == (int)ModPl.plM4)
                 filename = System.IO.Path.GetDirectoryName(Application.ExecutablePath) + @"\SetUp\AxisAssignmentsPresets\" + gameCombo.Text.Replace("✱", "") + @"\" + letter + @"\4Dof\Standart\standart_preset";
 
-            if (Settings.modelPlatform == 4)
+            if (Settings.modelPlatform == (int)ModPl.plM6)
                 filename = System.IO.Path.GetDirectoryName(Application.ExecutablePath) + @"\SetUp\AxisAssignmentsPresets\" + gameCombo.Text.Replace("✱", "") + @"\" + letter + @"\6Dof\Standart\standart_preset";
 
             if (System.IO.File.Exists(filename))
@@ -588,13 +588,13 @@ namespace GameEngine
             else
                 letter = "B";
 
-            if (Settings.modelPlatform == 0 || Settings.modelPlatform == 1)
+            if (Settings.modelPlatform == (int)ModPl.plM2 || Settings.modelPlatform == (int)ModPl.plM2M4)
                 filename = System.IO.Path.GetDirectoryName(Application.ExecutablePath) + @"\SetUp\AxisAssignmentsPresets\" + gameCombo.Text.Replace("✱", "") + @"\" + letter + @"\2Dof\Max\max_preset";
 
-            if (Settings.modelPlatform == 2 || Settings.modelPlatform == 3)
+            if (Settings.modelPlatform == (int)ModPl.plM3 || Settings.modelPlatform == (int)ModPl.plM4)
                 filename = System.IO.Path.GetDirectoryName(Application.ExecutablePath) + @"\SetUp\AxisAssignmentsPresets\" + gameCombo.Text.Replace("✱", "") + @"\" + letter + @"\4Dof\Max\max_preset";
 
-            if (Settings.modelPlatform == 4)
+            if (Settings.modelPlatform == (int)ModPl.plM6)
                 filename = System.IO.Path.GetDirectoryName(Application.ExecutablePath) + @"\SetUp\AxisAssignmentsPresets\" + gameCombo.Text.Replace("✱", "") + @"\" + letter + @"\6Dof\Max\max_preset";
 
             if (System.IO.File.Exists(filename))
