@@ -1,7 +1,7 @@
 /* Stand-in for the RBR game, started under the game's process name (GameTelemetry matches the
  * name of the running executable):
  *   gcc -o RichardBurnsRally_SSE rbr-game.c && ./RichardBurnsRally_SSE <port> <values file>
- * 50 times a second it sends a UDPPacket (006_RBRGamePlugin/src/UDPPacket.cs: floats m1..m100, then
+ * 50 times a second it sends a UDPPacket (RBR_GamePlugin/src/UDPPacket.cs: floats m1..m100, then
  * 400 bytes of data) to 127.0.0.1:<port>, its m fields set from lines like "m1=2.5" in the values
  * file (the others 0). The file is read again before every packet, so editing it changes the
  * telemetry. Runs until it is stopped. */
