@@ -1,5 +1,5 @@
 /* Stand-in for the native SimConnect library (SimConnect.dll / libSimConnect.so), called members
- * only, as Module1 of 004_SimConnectUDP and MFS2020_GamePlugin calls them. The "sim" is the text
+ * only, as Module1 of SimConnect_UDP and MFS2020_GamePlugin calls them. The "sim" is the text
  * file named by SIMCONNECT_STUB_DATA, one "DATUM NAME=value" per line (e.g. "PLANE PITCH
  * DEGREES=2.5"), read again for every data request; a datum missing from it is 0. Without a
  * readable file the sim is not running and Open fails. Data are sent as FLOAT64, the only type
