@@ -10,7 +10,7 @@ While it runs it is registered in Mono's registry as Windows' USB driver registe
 PortName = the port), where SerialInterface.ComPortNamesVidPid looks for it.
 The program must run with LD_PRELOAD=<this folder>/libptyioctl.so (built here on first start).
 
-  python3 stubs/controller/controller.py 001_GameEngine/src/bin/Debug/net48 [--port COM3] [--serial 20000] [--vid 0483] [--pid 5740] [--log FILE]
+  python3 stubs/controller/controller.py GameEngine/src/bin/Debug/net48 [--port COM3] [--serial 20000] [--vid 0483] [--pid 5740] [--log FILE]
 """
 import argparse, os, select, shutil, signal, subprocess, sys, time
 

@@ -237,7 +237,7 @@ public class DialogTests : IClassFixture<MainWindow>
 
             // The game runs (its plug-in, a process under its name) and sends to its UDP port.
             Directory.CreateDirectory("SetUp/Plugins");
-            File.Copy("../../../../../001_GameEngine/src/bin/Debug/net48/SetUp/Plugins/RBR_GamePlugin.dll", "SetUp/Plugins/RBR_GamePlugin.dll", true);
+            File.Copy("../../../../../GameEngine/src/bin/Debug/net48/SetUp/Plugins/RBR_GamePlugin.dll", "SetUp/Plugins/RBR_GamePlugin.dll", true);
             Plugin plugin = Settings.plugins.Find(p => p.gameName == game);
             plugin.processName = "dlgtestgame";
             string exe = Path.Combine(Path.GetTempPath(), plugin.processName);
@@ -286,7 +286,7 @@ public class DialogTests : IClassFixture<MainWindow>
         Plugin ac = Settings.plugins.Find(p => p.gameName == "AssettoCorsa"), mfs = Settings.plugins.Find(p => p.gameName == "MFS2020");
         Directory.CreateDirectory("SetUp/Plugins");
         File.Delete("SetUp/Plugins/AssettoCorsa_GamePlugin.dll");
-        File.Copy("../../../../../001_GameEngine/src/bin/Debug/net48/SetUp/Plugins/MFS2020_GamePlugin.dll", "SetUp/Plugins/MFS2020_GamePlugin.dll", true);
+        File.Copy("../../../../../GameEngine/src/bin/Debug/net48/SetUp/Plugins/MFS2020_GamePlugin.dll", "SetUp/Plugins/MFS2020_GamePlugin.dll", true);
         Func<string, Process> start = name =>
         {
             File.Copy("/bin/sleep", Path.Combine(Path.GetTempPath(), name), true);

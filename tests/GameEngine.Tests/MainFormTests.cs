@@ -275,7 +275,7 @@ public class MainFormTests : IClassFixture<MainWindow>
         const string game = "MFS2020";
         mainForm m = w.Main;
         Directory.CreateDirectory("SetUp/Plugins");
-        File.Copy(Path.Combine(dir, "../../../../../001_GameEngine/src/bin/Debug/net48/SetUp/Plugins", game + "_GamePlugin.dll"), "SetUp/Plugins/" + game + "_GamePlugin.dll", true);
+        File.Copy(Path.Combine(dir, "../../../../../GameEngine/src/bin/Debug/net48/SetUp/Plugins", game + "_GamePlugin.dll"), "SetUp/Plugins/" + game + "_GamePlugin.dll", true);
         Func<Plugin> plugin = () => Settings.plugins.Find(p => p.gameName == game);
         Func<string> saved = () => { Settings.Load().Wait(); return plugin().path + "|" + plugin().processName; };
         Func<object[]> button = () => w.Ui(() => new object[] { m.patchGameButton.Text, m.patchGameButton.Visible, ((List<int>)w.Field("redIndexesGameCombo")).Contains(m.gameCombo.SelectedIndex) });
