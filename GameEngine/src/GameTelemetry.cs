@@ -546,24 +546,27 @@ namespace GameEngine
             return 0;
         }
 
+        /// <summary>
+        /// Plugins are found by convention: SetUp\Plugins\&lt;game&gt;_GamePlugin.dll in the
+        /// program's folder, holding the type &lt;game&gt;_GamePlugin.GamePlugin. A missing file or
+        /// type throws.
+        /// </summary>
+        public static IPlugin_Game LoadPlugin(string gameName)
+        {
+            Assembly pluginAssembly = Assembly.LoadFrom(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "SetUp", "Plugins", gameName + "_GamePlugin.dll"));
+            Type pluginType = pluginAssembly.GetType(gameName + "_GamePlugin.GamePlugin");
+            return (IPlugin_Game)Activator.CreateInstance(pluginType);
+        }
+
         void StartMemoryHook(string gameName)
         {
             MLog.Log("StartMemoryHook " + gameName, MLog.LogType.INFO);
 
-            Assembly pluginAssembly;
-            Type pluginType;
-            string pluginTypeName;
-
-            // Plugins are found by convention: SetUp\Plugins\<game>_GamePlugin.dll holding the
-            // type <game>_GamePlugin.GamePlugin. A missing file or type is logged and no reader
-            // starts.
+            // A missing file or type is logged and no reader starts.
             IPlugin_Game gamePlugin;
             try
             {
-                pluginAssembly = Assembly.LoadFrom(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "SetUp", "Plugins", gameName + "_GamePlugin.dll"));
-                pluginTypeName = gameName + "_GamePlugin.GamePlugin";
-                pluginType = pluginAssembly.GetType(pluginTypeName);
-                gamePlugin = (IPlugin_Game)Activator.CreateInstance(pluginType);
+                gamePlugin = LoadPlugin(gameName);
             }
             catch (Exception e)
             {
@@ -648,17 +651,10 @@ namespace GameEngine
         {
             MLog.Log("StartMemoryReader " + gameName, MLog.LogType.INFO);
 
-            Assembly pluginAssembly;
-            Type pluginType;
-            string pluginTypeName;
-
             IPlugin_Game gamePlugin;
             try
             {
-                pluginAssembly = Assembly.LoadFrom(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "SetUp", "Plugins", gameName + "_GamePlugin.dll"));
-                pluginTypeName = gameName + "_GamePlugin.GamePlugin";
-                pluginType = pluginAssembly.GetType(pluginTypeName);
-                gamePlugin = (IPlugin_Game)Activator.CreateInstance(pluginType);
+                gamePlugin = LoadPlugin(gameName);
             }
             catch (Exception e)
             {
@@ -760,14 +756,7 @@ namespace GameEngine
                 EndPoint Remote = sender;
 
 
-                Assembly pluginAssembly;
-                Type pluginType;
-                string pluginTypeName;
-
-                pluginAssembly = Assembly.LoadFrom(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "SetUp", "Plugins", gameName + "_GamePlugin.dll"));
-                pluginTypeName = gameName + "_GamePlugin.GamePlugin";
-                pluginType = pluginAssembly.GetType(pluginTypeName);
-                IPlugin_Game gamePlugin = (IPlugin_Game)Activator.CreateInstance(pluginType);
+                IPlugin_Game gamePlugin = LoadPlugin(gameName);
 
                 thData = new Thread(new ThreadStart(() => 
                 {

@@ -328,13 +328,8 @@ namespace GameEngine
 		void patchGameButton_Click(object sender, EventArgs e)
 		{
 			string game = gameCombo.Text.Replace("✱", "");
-			// Plugins are found by naming convention: SetUp\Plugins\<game>_GamePlugin.dll must
-			// contain the type <game>_GamePlugin.GamePlugin, in the program's folder as GameTelemetry
-			// loads it.
-			Assembly assembly = Assembly.LoadFrom(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "SetUp", "Plugins", game + "_GamePlugin.dll"));
-			string typeName = game + "_GamePlugin.GamePlugin";
-			Type type = assembly.GetType(typeName);
-			Game_PluginAPI.IPlugin_Game plugin_game = (Game_PluginAPI.IPlugin_Game)Activator.CreateInstance(type);
+			// The plug-in is loaded as GameTelemetry loads it for a game session.
+			Game_PluginAPI.IPlugin_Game plugin_game = GameTelemetry.LoadPlugin(game);
 			// The button caption doubles as the patch state. "Настроить" means the game is not
 			// patched yet, and any other caption runs the unpatch branch. It must stay identical
 			// to the captions set in modeCombo_SelectedIndexChanged and in the branches below.
