@@ -1,6 +1,5 @@
 using System;
 using System.Drawing;
-using System.Drawing.Drawing2D;
 using System.Linq;
 using System.Text;
 using System.Threading;
@@ -131,14 +130,7 @@ namespace GameEngine
         /// </summary>
         public void makeArround()
         {
-            GraphicsPath path = new GraphicsPath();
-            int r = 20;
-            path.AddArc(0, 0, r, r, 180, 90);
-            path.AddArc(Width - r, 0, r, r, 270, 90);
-            path.AddArc(Width - r, Height - r, r, r, 0, 90);
-            path.AddArc(0, Height - r, r, r, 90, 90);
-            path.CloseFigure();
-            Region = new Region(path);
+            Region = new Region(mainForm.RoundedRect(new Rectangle(0, 0, Width, Height), 10));
         }
 
         string gameName()
